@@ -82,10 +82,12 @@ Module ModuloGeneral
     Public sArcConf As String = Application.LocalUserAppDataPath & "\config.ini"
     Public sCarpetacsv As String = ""
     Public sKey As String = "CHANGEME"
-    Public ClaveEncripto64 As String = "<BASE64_KEY>"
+    Public ClaveEncripto64 As String = "UqJApvAqTI49KMR9MlI6IdYt156U2tDy"
     Public BusquedaAlternativo As _NuevoItemConversion
     Public Usuario As ClsUsuario = New ClsUsuario() 'Para almacenar el usuario que ingreso al sistema
     Public BodegasIgnoradas As New List(Of String)
+    'Productos guardados en memoria (clsItemListado), con el codigo del producto como clave
+    Public Memoria As New Collection
 
     Structure _InfoSucursales
         Dim Codigo As String
@@ -262,7 +264,7 @@ Module ModuloGeneral
         Dim vectorInicial() As Byte = System.Text.Encoding.ASCII.GetBytes(sClave.Substring(0, 8))
 
         'Se guarda la llave
-        keyArray = Convert.FromBase64String("<BASE64_KEY>")
+        keyArray = Convert.FromBase64String("UqJApvAqTI49KMR9MlI6IdYt156U2tDy")
 
         'Se guarda el mensaje que desea enviar a cifrar 
         Arreglo_a_Cifrar = UTF8Encoding.UTF8.GetBytes(dato)
@@ -315,7 +317,7 @@ Module ModuloGeneral
         Dim keyArray As Byte()
         Dim vectorInicial() As Byte = System.Text.Encoding.ASCII.GetBytes(sClave.Substring(0, 8))
 
-        keyArray = Convert.FromBase64String("<BASE64_KEY>")
+        keyArray = Convert.FromBase64String("UqJApvAqTI49KMR9MlI6IdYt156U2tDy")
         Arreglo_a_Descifrar = Convert.FromBase64String(Dato)
 
         Dim tdes As New Security.Cryptography.TripleDESCryptoServiceProvider
@@ -346,6 +348,30 @@ Module ModuloGeneral
         Return System.Text.Encoding.UTF8.GetString _
           (tdes.CreateDecryptor().TransformFinalBlock(Arreglo_a_Descifrar, 0, Arreglo_a_Descifrar.Length))
 
+    End Function
+
+    'Completa con ceros a la izquierda hasta el largo pedido; un texto mas largo queda igual
+    Public Function Ceros_Izquierda(ByVal sTexto As String, ByVal iLargo As Integer) As String
+        Return If(sTexto, "").PadLeft(iLargo, "0"c)
+    End Function
+
+    'Quita los ceros a la izquierda, deshace Ceros_Izquierda
+    Public Function RemueveCerosIzquierda(ByVal sTexto As String) As String
+        Return If(sTexto, "").TrimStart("0"c)
+    End Function
+
+    'CORRIGE EL SEPARADOR DECIMAL PARA ALEMANIA, EUROPA, ETC.
+    Public Function CorrigeDecimal(ByVal vOriginal As Double) As String
+        Dim lcl_separador As String, lcl_return As String = ""
+        lcl_separador = My.Application.Culture.NumberFormat.NumberDecimalSeparator
+        If lcl_separador <> "." Then
+            lcl_return = CStr(vOriginal)
+            lcl_return = Replace(lcl_return, lcl_separador, ".")
+        Else
+            lcl_return = CStr(vOriginal)
+        End If
+
+        Return lcl_return
     End Function
 
 End Module

@@ -172,7 +172,7 @@ Public Class frmOrdenCompra
                 ' SelectedIndex is -1 with no selection, which stores 0.
                 .UNIMULTI = Alternativo.CmbUnidad.SelectedIndex + 1
                 ' NOKOPRAL keeps at most the first 50 characters.
-                .NOKOPRAL = Left(Alternativo.TxtDescripcionProv.Text, 50)
+                .NOKOPRAL = Strings.Left(Alternativo.TxtDescripcionProv.Text, 50)
                 .Agregar()
 
                 ' This relies on grid row i holding _Orden.Productos(i). Reordering rows would
@@ -322,7 +322,7 @@ Public Class frmOrdenCompra
                 .NMARCA = ""
                 .TXTMULTI = Alternativo.TxtTexto.Text
                 .UNIMULTI = Alternativo.CmbUnidad.SelectedIndex + 1
-                .NOKOPRAL = Left(Alternativo.TxtDescripcionProv.Text, 50)
+                .NOKOPRAL = Strings.Left(Alternativo.TxtDescripcionProv.Text, 50)
                 .Guardar()
 
                 Dim Producto = _Orden.Productos(IndiceFila)
