@@ -1,0 +1,68 @@
+Imports System.IO
+
+''' <summary>
+''' Lo que las pruebas comparten: la conexión al sustituto de SQL Server, archivos de
+''' configuración nuevos y el manejo de las ventanas que el programa abre (MsgBox y diálogos).
+''' </summary>
+Module Ayudas
+
+    Public ReadOnly Puerto As String = If(Environment.GetEnvironmentVariable("GCOMPRA_PORT"), "14330")
+
+    ''' <summary>Deja los globales como los deja el arranque, contra el sustituto y con archivos nuevos.</summary>
+    Public Sub Conecta()
+        ConexionInfo.Server = "127.0.0.1"
+        ConexionInfo.Puerto = CInt(Puerto)
+        ConexionInfo.User_Name = "sa"
+        ConexionInfo.Password = "gcompra"
+        ConexionInfo.Database = "ERP"
+        ConexionInfo.Language = "Español"
+        sConexion = "uid=sa;pwd=gcompra;database=ERP;language=Español;address=127.0.0.1," & Puerto & ";"
+        sArcConf = Path.Combine(Path.GetTempPath(), "gcompra-" & Guid.NewGuid.ToString("N") & ".ini")
+        Empresa = "01"
+        TablaCompras = "TABPP01"
+        CreaBaseDatosLocal()
+    End Sub
+
+    ''' <summary>
+    ''' Ejecuta la acción; cada ventana que se abra mientras tanto (un MsgBox, un diálogo) pasa
+    ''' por alAbrir, o se cierra si alAbrir es Nothing. Devuelve los textos de los MsgBox.
+    ''' </summary>
+    Public Function Durante(accion As Action, Optional alAbrir As Action(Of Form) = Nothing) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim vistas As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim reloj As New Timer With {.Interval = 300}
+        AddHandler reloj.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If Not f.Visible OrElse vistas.Contains(f) Then Continue For
+                    vistas.Add(f)
+                    If f.GetType.Name = "MessageBoxForm" Then
+                        textos.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                        f.Close()
+                    ElseIf alAbrir Is Nothing Then
+                        f.Close()
+                    Else
+                        alAbrir(f)
+                    End If
+                Next
+            End Sub
+        reloj.Start()
+        Try
+            accion()
+            Application.DoEvents()
+        Finally
+            reloj.Stop()
+            reloj.Dispose()
+        End Try
+        Return textos
+    End Function
+
+    ''' <summary>Muestra el formulario (corre su Load) sin bloquear.</summary>
+    Public Function Abre(Of T As {Form, New})() As T
+        Dim f As New T
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+End Module
