@@ -19,7 +19,7 @@ Module Ayudas
         sConexion = "uid=sa;pwd=gcompra;database=ERP;language=Español;address=127.0.0.1," & Puerto & ";"
         sArcConf = Path.Combine(Path.GetTempPath(), "gcompra-" & Guid.NewGuid.ToString("N") & ".ini")
         Empresa = "01"
-        TablaCompras = "TABPP01"
+        TablaCompras = "TABPP01C"
         CreaBaseDatosLocal()
     End Sub
 
