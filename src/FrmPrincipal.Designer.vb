@@ -45,7 +45,7 @@ Partial Class FrmPrincipal
         'mnuSeleccion
         '
         Me.mnuSeleccion.Name = "mnuSeleccion"
-        Me.mnuSeleccion.Text = "Seleccionar productos"
+        Me.mnuSeleccion.Text = "Selección"
         '
         'mnuMemoria
         '
@@ -60,22 +60,22 @@ Partial Class FrmPrincipal
         'mnuComprasPeriodo
         '
         Me.mnuComprasPeriodo.Name = "mnuComprasPeriodo"
-        Me.mnuComprasPeriodo.Text = "Compras del período"
+        Me.mnuComprasPeriodo.Text = "Compras período"
         '
         'mnuCartera
         '
         Me.mnuCartera.Name = "mnuCartera"
-        Me.mnuCartera.Text = "Gestión de cartera"
+        Me.mnuCartera.Text = "Cartera"
         '
         'mnuOrdenesPortal
         '
         Me.mnuOrdenesPortal.Name = "mnuOrdenesPortal"
-        Me.mnuOrdenesPortal.Text = "Órdenes del portal"
+        Me.mnuOrdenesPortal.Text = "Órdenes portal"
         '
         'mnuListarOC
         '
         Me.mnuListarOC.Name = "mnuListarOC"
-        Me.mnuListarOC.Text = "Órdenes pendientes"
+        Me.mnuListarOC.Text = "OC pendientes"
         '
         'mnuPreviewXML
         '
@@ -110,7 +110,7 @@ Partial Class FrmPrincipal
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1000, 500)
+        Me.ClientSize = New System.Drawing.Size(1100, 550)
         Me.Controls.Add(Me.ListView1)
         Me.Controls.Add(Me.MenuStrip1)
         Me.MainMenuStrip = Me.MenuStrip1
