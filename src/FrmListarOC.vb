@@ -113,8 +113,8 @@ Public Class FrmListarOC
             cFu = Ceros_Izquierda(cFu, 10)
             iResp = Enc.Buscar(cFu, "NUDO")
 
-            ' Only orders that Buscar finds in the MAEEDO result (return value 0) are listed; the
-            ' rest are skipped silently.
+            ' Only orders that Buscar does not find in the MAEEDO result (return value 0) are
+            ' listed; those already there are skipped silently.
             If iResp = 0 Then
                 'Esta en las Fichas de Clientes
                 MaE.Buscar(Enc.ENDOFI, "KOEN")

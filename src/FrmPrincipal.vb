@@ -98,6 +98,7 @@ Public Class FrmPrincipal
         Dim oForm As New frmCompras
         oForm.ItemSeleccionado = Info.Item
         oForm.Periodo = ListView1.Columns(Columna).Text
+        oForm.LlenaListaCompras()
         oForm.ShowDialog()
     End Sub
 
@@ -109,6 +110,15 @@ Public Class FrmPrincipal
             oForm.DataGridView1.Rows.Add(oItem.Codigo, oItem.Descripcion)
         Next
         oForm.ShowDialog()
+        ' Bajo Mono la grilla borra la fila con Supr sin lanzar UserDeletingRow: queda en Memoria
+        ' sólo lo que sigue en la grilla.
+        Dim Quedan As New List(Of String)
+        For Each Fila As DataGridViewRow In oForm.DataGridView1.Rows
+            Quedan.Add(Fila.Cells("Codigo").Value)
+        Next
+        For Each oItem In Memoria.Cast(Of clsItemListado).ToList()
+            If Not Quedan.Contains(oItem.Codigo) Then Memoria.Remove(oItem.Codigo)
+        Next
         MuestraLista()
     End Sub
 

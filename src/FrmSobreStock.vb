@@ -570,7 +570,7 @@ Public Class FrmSobreStock
         Dim QuiebreStock As Double
         Dim ValorSobreStock As Double
 
-        Analisis.Buscar(DataGridView1.Rows(SeleccionMenu.Fila).Cells("Codigo").Value.ToString, "KOPR")
+        Analisis.CargaDatos(Analisis.Datos.Rows.IndexOf(Analisis.Datos.Select("KOPR = '" & DataGridView1.Rows(SeleccionMenu.Fila).Cells("Codigo").Value.ToString & "' AND KOSU = '" & DataGridView1.Rows(SeleccionMenu.Fila).Cells(0).Value.ToString.Trim & "'")(0)))
 
         QuiebreStock = CalculaQuiebre(12, Analisis.KOSU, Analisis.KOPR)
 
@@ -610,7 +610,7 @@ Public Class FrmSobreStock
             Row.Selected = True
             aBuscaRegs = Analisis.Datos.Select("KOPR = '" & Row.Cells("Codigo").Value.ToString & "' AND KOSU = '" & Row.Cells(0).Value.ToString.Trim & "'")
 
-            Analisis.Buscar(Row.Cells("Codigo").Value.ToString, "KOPR")
+            Analisis.CargaDatos(Analisis.Datos.Rows.IndexOf(aBuscaRegs(0)))
 
             QuiebreStock = CalculaQuiebre(12, Analisis.KOSU, Analisis.KOPR)
 

@@ -29,12 +29,18 @@ Module ModuloInicio
                     ";database=" & ConexionInfo.Database & ";language=" & ConexionInfo.Language &
                     ";address=" & ConexionInfo.Server & "," & ConexionInfo.Puerto.ToString & ";"
         End If
+        CreaBaseDatosLocal()
         If Trim(ConexionInfo.Server) = "" OrElse Not ConexionValida() Then
             Dim oConfiguracion As New frmConfiguracion
             oConfiguracion.ShowDialog()
+            ' Sin conexión la ventana no trae empresas ni listas; con la conexión ya guardada se
+            ' abre otra vez para elegirlas.
+            If Trim(Empresa) = "" AndAlso ConexionValida() Then
+                oConfiguracion = New frmConfiguracion
+                oConfiguracion.ShowDialog()
+            End If
         End If
 
-        CreaBaseDatosLocal()
         If My.Settings.IgnorarBodegas <> "" Then BodegasIgnoradas.AddRange(Split(My.Settings.IgnorarBodegas, ","))
 
         Dim oLogin As New LoginForm1

@@ -7,7 +7,7 @@ Imports System.Data.sqlClient
 ''' then mirror the change into Datos.
 ''' </summary>
 Public Class clsTablaTABBO
-    Private lcl_ConnectionString As String = "uid=usuario;pwd=<password>;database=rd083bd01;language=Español;network=DBMSSOCN;address=db.example,8058;"
+    Private lcl_ConnectionString As String = sConexion
     Private lcl_Tabla As String = "TABBO"
     Private lcl_DireccionDatos As String = ""
     Private lcl_ParametrosConexion As String

@@ -136,6 +136,9 @@ Public Class frmCompras
             MsgBox(ex.Message)
             Exit Sub
         End Try
+        ' CargarDocumento only finds purchase orders (OCC); a delivery-note or invoice number
+        ' comes back with no lines and opens nothing.
+        If IsNothing(OC.Lineas) Then Exit Sub
 
         tablaRuts = New clsTablaMAEEN
 

@@ -262,13 +262,12 @@ Partial Class frmConfiguracion
         '
         'btnExportarTablaProveedores
         '
-        Me.btnExportarTablaProveedores.Location = New System.Drawing.Point(0, 194)
+        Me.btnExportarTablaProveedores.Location = New System.Drawing.Point(0, 136)
         Me.btnExportarTablaProveedores.Name = "btnExportarTablaProveedores"
         Me.btnExportarTablaProveedores.Size = New System.Drawing.Size(135, 23)
         Me.btnExportarTablaProveedores.TabIndex = 82
         Me.btnExportarTablaProveedores.Text = "Exportar Datos Locales"
         Me.btnExportarTablaProveedores.UseVisualStyleBackColor = True
-        Me.btnExportarTablaProveedores.Visible = False
         '
         'btnImportarTablaProveedores
         '
@@ -278,7 +277,6 @@ Partial Class frmConfiguracion
         Me.btnImportarTablaProveedores.TabIndex = 81
         Me.btnImportarTablaProveedores.Text = "Importa Datos Locales"
         Me.btnImportarTablaProveedores.UseVisualStyleBackColor = True
-        Me.btnImportarTablaProveedores.Visible = False
         '
         'btnConversiones
         '
@@ -289,7 +287,6 @@ Partial Class frmConfiguracion
         Me.btnConversiones.Text = "Conversiones"
         Me.ToolTip1.SetToolTip(Me.btnConversiones, "Genera un archivo excel con la estructura de las conversiones")
         Me.btnConversiones.UseVisualStyleBackColor = True
-        Me.btnConversiones.Visible = False
         '
         'btnExaminar
         '
@@ -300,7 +297,6 @@ Partial Class frmConfiguracion
         Me.btnExaminar.Text = "&Examinar"
         Me.ToolTip1.SetToolTip(Me.btnExaminar, "Examina para establecer el archivo de tabla de conversiones")
         Me.btnExaminar.UseVisualStyleBackColor = True
-        Me.btnExaminar.Visible = False
         '
         'txtConversiones
         '
@@ -311,7 +307,6 @@ Partial Class frmConfiguracion
         Me.txtConversiones.Size = New System.Drawing.Size(192, 20)
         Me.txtConversiones.TabIndex = 6
         Me.ToolTip1.SetToolTip(Me.txtConversiones, "Archivo de conversiones para las compras")
-        Me.txtConversiones.Visible = False
         '
         'Label9
         '
@@ -321,7 +316,6 @@ Partial Class frmConfiguracion
         Me.Label9.Size = New System.Drawing.Size(96, 13)
         Me.Label9.TabIndex = 5
         Me.Label9.Text = "Arc. Conversiones:"
-        Me.Label9.Visible = False
         '
         'btnTablaSucursales
         '

@@ -63,6 +63,7 @@ Public Class frmConfiguracion
         ' Without a stored company "01" is used. When no row matches, the first company is
         ' selected.
         sConfGeneral = cConfig.IniGet(sArcConf, "General", "Empresa", "01")
+        txtConversiones.Text = cConfig.IniGet(sArcConf, "General", "Conversiones", "")
         iSeleccion = 0
         cmbEmpresa.Items.Clear()
         cEmpresas.Clear()
@@ -76,6 +77,7 @@ Public Class frmConfiguracion
             If oEmpresa.EMPRESA = sConfGeneral Then
                 iSeleccion = I
             End If
+            oEmpresa.MoveNext()
         Next
         ' With an empty company list, index 0 is out of range; the Try lets the form keep loading.
         Try
@@ -207,6 +209,7 @@ Public Class frmConfiguracion
         TablaCompras = objLista.texto
         cConfig.IniWrite(sArcConf, "General", "Empresa", objEmpresa.texto)
         cConfig.IniWrite(sArcConf, "General", "ListaCompras", objLista.texto)
+        cConfig.IniWrite(sArcConf, "General", "Conversiones", txtConversiones.Text)
     End Sub
 
     Private Sub btnNueva_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNueva.Click

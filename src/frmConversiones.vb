@@ -39,6 +39,9 @@ Public Class frmConversiones
                 oTablaConversiones.RANDOM = CDbl(e.FormattedValue)
             End If
             oTablaConversiones.Cambiado = True
+            ' Mono commits the edit before CellLeave, which then sees no change, so the record is
+            ' also written here.
+            oTablaConversiones.Guardar()
         End If
     End Sub
 
@@ -238,6 +241,9 @@ Public Class frmConversiones
             ' the import finishes.
             Application.DoEvents()
         Loop
+        ' The window's own table is reloaded so that editing, filtering and deleting reach the
+        ' imported rows.
+        oTablaConversiones.RecargaDatosTabla()
 
 
         Me.Cursor = Cursors.Default

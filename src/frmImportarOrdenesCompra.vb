@@ -362,15 +362,15 @@ Public Class frmImportarOrdenesCompra
             existedo = oOrdenes.EjecutaQry("SELECT IDMAEEDO, NUDO FROM MAEEDO WITH ( NOLOCK ) WHERE TIDO = 'OCC' AND NUDO = '" & item1.Text.Replace("'", "''") & "'")
             haylib = oKasiedo.EjecutaQry("SELECT NUDO FROM KASIEDO WITH ( NOLOCK ) WHERE TIDO = 'OCC' AND LIBRO = '" & item1.Text.Replace("'", "''") & "'")
             If existedo > 0 Then
-                item1.SubItems.Add("Cargado")
+                item1.SubItems(5).Text = "Cargado"
                 item1.UseItemStyleForSubItems = False
                 item1.SubItems(5).BackColor = Color.LightCoral
             ElseIf haylib > 0 Then
-                item1.SubItems.Add("Procesado")
+                item1.SubItems(5).Text = "Procesado"
                 item1.UseItemStyleForSubItems = False
                 item1.SubItems(5).BackColor = Color.LightYellow
             ElseIf item1.SubItems(5).Text = "Anulado" Then
-                item1.SubItems.Add("Anulado")
+                item1.SubItems(5).Text = "Anulado"
                 item1.UseItemStyleForSubItems = False
                 item1.SubItems(5).BackColor = Color.Violet
             Else
@@ -396,6 +396,7 @@ Public Class frmImportarOrdenesCompra
                     If chkGrabar.Checked Then
                         item1.SubItems(5).Text = "Procesado"
                         item1.SubItems(5).BackColor = Color.LightYellow
+                        oOrden.Estado = "Procesado"
                         Dim porciva As Single = 19.0
                         oKasiedo.NuevoRegistro()
                         With oKasiedo
@@ -604,6 +605,7 @@ Public Class frmImportarOrdenesCompra
                 n += 1
             Next
             [oF]._Orden = oC
+            [oF].btnCodigoAlt.Visible = True
             [oF].ShowDialog(Me)
 
         End If
@@ -898,9 +900,9 @@ GoHere:
                     End If
                 Next
             End If
-            ' With no stored pair, the user is asked, and the answer (frm.Tag) is appended to the
-            ' setting and saved. Bodega stays empty for this order; the stored pair applies from
-            ' the next load on, and the dialog does not appear again for that branch.
+            ' With no stored pair, the user is asked, and the answer (frm.Tag) is this order's
+            ' warehouse and is appended to the setting and saved, so the dialog does not appear
+            ' again for that branch.
             If sucursal.Bodega = "" Then
                 If rows.Count > 0 Then
                     Dim frm As New FrmSeleccionBodega
@@ -916,6 +918,7 @@ GoHere:
                         End If
                         My.Settings.Bodegas = linea
                         My.Settings.Save()
+                        sucursal.Bodega = frm.Tag
                     End If
                 End If
             End If
@@ -1051,9 +1054,9 @@ GoHere:
 
     ''' <summary>
     ''' The supplier and branch filters are independent: each rebuilds the whole list from Ordenes
-    ''' and ignores the other combo. Statuses come from each order's Estado, so statuses that
-    ''' Procesar set only on rows are not carried over. Any unrecognised Estado is reset to
-    ''' Pendiente.
+    ''' and ignores the other combo. Statuses come from each order's Estado, which Procesar sets
+    ''' for the orders it writes; its other row statuses are not carried over. Any unrecognised
+    ''' Estado is reset to Pendiente.
     ''' </summary>
     Private Sub CmbProveedores_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbProveedores.SelectedIndexChanged
         If CmbProveedores.SelectedIndex = 0 Then

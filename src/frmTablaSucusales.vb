@@ -27,8 +27,7 @@ Public Class frmTablaSucusales
                 If DataGridView1.Item(0, i).Value = "" Then
                     Exit For
                 End If
-                .Buscar(DataGridView1(0, i).Value, "NOKOSU")
-                nPos = oTablaSucursal.Buscar(.KOSU, "CODIGO")
+                nPos = .Buscar(DataGridView1(0, i).Value, "NOKOSU")
                 ' Rows update only when Buscar returns nonzero.
                 If nPos <> 0 Then
                     ' Quotes are doubled to keep the text inside the SQL literals. The code goes

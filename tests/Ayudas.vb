@@ -20,6 +20,7 @@ Module Ayudas
         sArcConf = Path.Combine(Path.GetTempPath(), "gcompra-" & Guid.NewGuid.ToString("N") & ".ini")
         Empresa = "01"
         TablaCompras = "TABPP01C"
+        File.Delete(Path.Combine(Application.UserAppDataPath, "GCompra.mdb"))
         CreaBaseDatosLocal()
     End Sub
 

@@ -94,12 +94,17 @@ Namespace Global.Microsoft.Office.Interop.Excel
             mHoja = oHoja
         End Sub
 
-        ' Sorts the rows of the sheet's data (row 1 down to the last filled row; row 1 stays when Header is xlYes),
+        ' Sorts the rows of the sheet's data (row 1 down to the last filled row, or to the keys' last row as the
+        ' filter's range ends there; row 1 stays when Header is xlYes),
         ' ascending by the key columns in order: numbers and dates, then text ignoring case, then booleans, blanks last.
         Public Sub Apply()
             Dim iDesde As Integer = If(Header = XlYesNoGuess.xlYes, 2, 1)
+            Dim iHasta As Integer = mHoja.UltimaFila
+            For Each oCampo As SortField In SortFields.Campos
+                iHasta = Math.Min(iHasta, oCampo.Key.Fila2)
+            Next
             Dim aFilas As New List(Of Integer)
-            For i As Integer = iDesde To mHoja.UltimaFila
+            For i As Integer = iDesde To iHasta
                 aFilas.Add(i)
             Next
             Dim aOrden As List(Of Integer) = aFilas.OrderBy(Function(i) i, Comparer(Of Integer).Create(AddressOf ComparaFilas)).ToList()

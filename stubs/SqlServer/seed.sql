@@ -24,17 +24,18 @@ INSERT INTO MAEEN (KOEN, SUEN, TIEN, NOKOEN) VALUES ('76111111', '', 'P', 'FERRE
 CREATE TEMP TABLE g_pr (i INT, kopr TEXT, sup INT, cost FLOAT);
 INSERT INTO g_pr VALUES (1, 'FE0001', 1, 4500), (2, 'FE0002', 1, 3900), (3, 'FE0003', 1, 2500), (4, 'FE0004', 4, 32000), (5, 'EL0001', 2, 38000), (6, 'EL0002', 2, 29000),
  (7, 'EL0003', 2, 1200), (8, 'EL0004', 2, 3500), (9, 'PI0001', 3, 14990), (10, 'PI0002', 3, 6490);
+-- MAEPR.NMARCA holds the code that tells which unit a portal quantity is in ('' or '1': first unit, '2': second unit, ...)
 INSERT INTO MAEPR (KOPR, NOKOPR, TIPR, FMPR, PFPR, HFPR, MRPR, NMARCA, UD01PR, UD02PR, RLUD, BLOQUEAPR, PROVEEDOR) VALUES
- ('FE0001', 'MARTILLO CARPINTERO 16 OZ', 'FPN', '01', '01', '01', 'STA', 'STANLEY', 'UN', 'CJ', 12, '', ''),
- ('FE0002', 'ALICATE UNIVERSAL 8 PULG', 'FPN', '01', '01', '01', 'STA', 'STANLEY', 'UN', 'CJ', 6, '', ''),
- ('FE0003', 'TORNILLO VOLCANITA 6X1 CAJA 100', 'FPN', '01', '02', '01', 'GEN', 'GENERICO', 'CJ', 'UN', 100, '', ''),
- ('FE0004', 'TALADRO PERCUTOR 650W', 'FPN', '01', '01', '02', 'BOS', 'BOSCH', 'UN', 'UN', 1, '', ''),
- ('EL0001', 'CABLE THHN 12 AWG ROLLO 100 MT', 'FPN', '02', '01', '01', 'MAD', 'MADECO', 'RL', 'MT', 100, '', ''),
- ('EL0002', 'CABLE THHN 14 AWG ROLLO 100 MT', 'FPN', '02', '01', '01', 'MAD', 'MADECO', 'RL', 'MT', 100, '', ''),
- ('EL0003', 'AMPOLLETA LED 9W E27 LUZ FRIA', 'FPN', '02', '02', '01', 'PHI', 'PHILIPS', 'UN', 'CJ', 10, '', ''),
- ('EL0004', 'TUBO LED 18W 120 CM', 'FPN', '02', '02', '01', 'PHI', 'PHILIPS', 'UN', 'CJ', 25, 'T', ''),
- ('PI0001', 'LATEX BLANCO INTERIOR GALON', 'FPN', '03', '01', '01', 'SHE', 'SHERWIN WILLIAMS', 'GL', 'UN', 1, '', ''),
- ('PI0002', 'ESMALTE SINTETICO ROJO 1/4 GALON', 'FPN', '03', '02', '01', 'SHE', 'SHERWIN WILLIAMS', 'UN', 'CJ', 6, '', '');
+ ('FE0001', 'MARTILLO CARPINTERO 16 OZ', 'FPN', '01', '01', '01', 'STA', '1', 'UN', 'CJ', 12, '', ''),
+ ('FE0002', 'ALICATE UNIVERSAL 8 PULG', 'FPN', '01', '01', '01', 'STA', '', 'UN', 'CJ', 6, '', ''),
+ ('FE0003', 'TORNILLO VOLCANITA 6X1 CAJA 100', 'FPN', '01', '02', '01', 'GEN', '', 'CJ', 'UN', 100, '', ''),
+ ('FE0004', 'TALADRO PERCUTOR 650W', 'FPN', '01', '01', '02', 'BOS', '', 'UN', 'UN', 1, '', ''),
+ ('EL0001', 'CABLE THHN 12 AWG ROLLO 100 MT', 'FPN', '02', '01', '01', 'MAD', '3', 'RL', 'MT', 100, '', ''),
+ ('EL0002', 'CABLE THHN 14 AWG ROLLO 100 MT', 'FPN', '02', '01', '01', 'MAD', '3', 'RL', 'MT', 100, '', ''),
+ ('EL0003', 'AMPOLLETA LED 9W E27 LUZ FRIA', 'FPN', '02', '02', '01', 'PHI', '', 'UN', 'CJ', 10, '', ''),
+ ('EL0004', 'TUBO LED 18W 120 CM', 'FPN', '02', '02', '01', 'PHI', '', 'UN', 'CJ', 25, 'T', ''),
+ ('PI0001', 'LATEX BLANCO INTERIOR GALON', 'FPN', '03', '01', '01', 'SHE', '', 'GL', 'UN', 1, '', ''),
+ ('PI0002', 'ESMALTE SINTETICO ROJO 1/4 GALON', 'FPN', '03', '02', '01', 'SHE', '2', 'UN', 'CJ', 6, '', '');
 INSERT INTO TABPRE (KOLT, KOPR, FEVI, RLUD, PP01UD, PP02UD, MG01UD, MG02UD) SELECT '01C', kopr, datetime('now', 'start of year'), 1, cost, cost, 0, 0 FROM g_pr;
 INSERT INTO TABPRE (KOLT, KOPR, FEVI, RLUD, PP01UD, PP02UD, MG01UD, MG02UD) SELECT '01P', kopr, datetime('now', 'start of year'), 1, round(cost * 1.5), round(cost * 1.5), 50, 50 FROM g_pr;
 INSERT INTO TABCODAL (KOPRAL, KOPR, NOKOPRAL, KOEN, NMARCA, CANTMINCOM, MULTDECOM, KOPRAL2, KOPRAL3, KOPRAL4, KOPRAL5, AUX01, AUX02, AUX03, AUX04, AUX05, AUX06, CONMULTI, UNIMULTI, MULTIPLO, TXTMULTI) VALUES
