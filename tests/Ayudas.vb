@@ -25,10 +25,11 @@ Module Ayudas
     End Sub
 
     ''' <summary>
-    ''' Ejecuta la acción; cada ventana que se abra mientras tanto (un MsgBox, un diálogo) pasa
-    ''' por alAbrir, o se cierra si alAbrir es Nothing. Devuelve los textos de los MsgBox.
+    ''' Ejecuta la acción; cada ventana que se abra mientras tanto (un diálogo) pasa por alAbrir,
+    ''' o se cierra si alAbrir es Nothing. Los MsgBox se cierran, o se aceptan si aceptar es True.
+    ''' Devuelve los textos de los MsgBox.
     ''' </summary>
-    Public Function Durante(accion As Action, Optional alAbrir As Action(Of Form) = Nothing) As List(Of String)
+    Public Function Durante(accion As Action, Optional alAbrir As Action(Of Form) = Nothing, Optional aceptar As Boolean = False) As List(Of String)
         Dim textos As New List(Of String)
         Dim vistas As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
         Dim reloj As New Timer With {.Interval = 300}
@@ -39,7 +40,7 @@ Module Ayudas
                     vistas.Add(f)
                     If f.GetType.Name = "MessageBoxForm" Then
                         textos.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                        f.Close()
+                        If aceptar Then f.DialogResult = DialogResult.OK Else f.Close()
                     ElseIf alAbrir Is Nothing Then
                         f.Close()
                     Else
@@ -65,5 +66,22 @@ Module Ayudas
         Application.DoEvents()
         Return f
     End Function
+
+    ''' <summary>Ejecuta SQL en el sustituto con @p0, @p1...; devuelve las filas como texto "a;b|c;d".</summary>
+    Public Function Sql(texto As String, ParamArray valores() As Object) As String
+        Dim oTabla As New DataTable
+        Using oCon As New SqlClient.SqlConnection(sConexion), oDA As New SqlClient.SqlDataAdapter(texto, oCon)
+            For i = 0 To valores.Length - 1
+                oDA.SelectCommand.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
+            oDA.Fill(oTabla)
+        End Using
+        Return String.Join("|", oTabla.Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))
+    End Function
+
+    ''' <summary>Llama a un método privado del formulario (un manejador de eventos).</summary>
+    Public Sub Llama(o As Object, metodo As String, ParamArray args() As Object)
+        o.GetType.GetMethod(metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, args)
+    End Sub
 
 End Module

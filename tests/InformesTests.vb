@@ -189,16 +189,6 @@ Public Class InformesTests
         Assert.False(d.ContainsKey("76111111"))
     End Sub
 
-    Private Shared Sub Sql(sQry As String, ParamArray aValores As Object())
-        Using oCon As New SqlClient.SqlConnection(sConexion), oCmd As New SqlClient.SqlCommand(sQry, oCon)
-            For i = 0 To aValores.Length - 1
-                oCmd.Parameters.AddWithValue("@p" & i.ToString, aValores(i))
-            Next
-            oCon.Open()
-            oCmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Shared Function Valor(c As DataVisualization.Charting.Chart, nSerie As Integer) As Double
         Return c.Series(nSerie).Points(0).YValues(0)
     End Function

@@ -17,45 +17,11 @@ Public Class ListaComprasTests
         SucursalSeleccionada = ""
     End Sub
 
-    Private Shared Function Sql(texto As String, ParamArray valores() As Object) As Object
-        Using oCon As New SqlClient.SqlConnection(sConexion), oCmd As New SqlClient.SqlCommand(texto, oCon)
-            For i = 0 To valores.Length - 1
-                oCmd.Parameters.AddWithValue("@p" & i, valores(i))
-            Next
-            oCon.Open()
-            Return oCmd.ExecuteScalar()
-        End Using
-    End Function
-
-    Private Shared Sub Llama(o As Object, metodo As String, ParamArray args() As Object)
-        o.GetType.GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
-    End Sub
-
     Private Shared Function Codigos(oLista As ListView) As String
         Return String.Join(",", oLista.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
     End Function
 
     ''' <summary>Como Durante, pero los MsgBox se contestan con Aceptar.</summary>
-    Private Shared Function Aceptando(accion As Action) As List(Of String)
-        Dim textos As New List(Of String)
-        Dim reloj As New Timer With {.Interval = 300}
-        AddHandler reloj.Tick,
-            Sub()
-                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm").ToList()
-                    textos.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                    f.DialogResult = DialogResult.OK
-                Next
-            End Sub
-        reloj.Start()
-        Try
-            accion()
-        Finally
-            reloj.Stop()
-            reloj.Dispose()
-        End Try
-        Return textos
-    End Function
-
     <Fact>
     Public Sub Filtrado_FamiliaPalabrasDocumentoYProveedor_DevuelveLosMarcados()
         Prepara()
@@ -92,11 +58,11 @@ Public Class ListaComprasTests
         f.ListView1.Items(0).Checked = True
         f.ListView1.Items(2).Checked = True
         f.cmbProveedor.SelectedItem = "IMPORTADORA ANDES LTDA"
-        Assert.Single(Aceptando(Sub() f.btnAsignarProveedor.PerformClick()))
+        Assert.Single(Durante(Sub() f.btnAsignarProveedor.PerformClick(), aceptar:=True))
         Assert.Equal("07654321", Sql("SELECT PROVEEDOR FROM MAEPR WHERE KOPR = 'EL0003'"))
         Assert.Equal("", Sql("SELECT PROVEEDOR FROM MAEPR WHERE KOPR = 'EL0002'"))
         f.cmbProveedor.SelectedIndex = 0
-        Aceptando(Sub() f.btnAsignarProveedor.PerformClick())
+        Durante(Sub() f.btnAsignarProveedor.PerformClick(), aceptar:=True)
         Assert.Equal("", Sql("SELECT PROVEEDOR FROM MAEPR WHERE KOPR = 'EL0003'"))
 
         f.cmbSucursales.SelectedIndex = 0
@@ -129,7 +95,7 @@ Public Class ListaComprasTests
         Assert.Equal(Format(Today, "MM-yyyy"), oLista.Columns(15).Text)
         Dim Vendido = Sql("SELECT SUM(CAPRCO1) FROM MAEDDO WHERE TIDO IN ('BLV','FCV') AND KOPRCT = 'EL0002' AND FEEMLI >= @p0",
                           DateSerial(Today.Year, Today.Month, 1))
-        Assert.Equal(Format(If(IsDBNull(Vendido), 0, Vendido), "#,##0"), oLista.Items(1).SubItems(15).Text)
+        Assert.Equal(Format(If(Vendido = "", 0, CDbl(Vendido)), "#,##0"), oLista.Items(1).SubItems(15).Text)
         Dim oItem As clsItemListado = Memoria("EL0002")
         Assert.Equal(CDbl(Sql("SELECT STFI1 FROM MAEPR WHERE KOPR = 'EL0002'")), oItem.Stock1)
 

@@ -21,46 +21,15 @@ Public Class OrdenesPortalTests
         Return oForm
     End Function
 
-    ''' <summary>Como Durante, pero los MsgBox se contestan con Aceptar.</summary>
-    Private Shared Function Con(accion As Action, Optional alAbrir As Action(Of Form) = Nothing) As List(Of String)
-        Dim textos As New List(Of String)
-        Dim vistas As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
-        Dim reloj As New Timer With {.Interval = 200}
-        AddHandler reloj.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If Not f.Visible OrElse vistas.Contains(f) Then Continue For
-                    vistas.Add(f)
-                    If f.GetType.Name = "MessageBoxForm" Then
-                        textos.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                        f.DialogResult = DialogResult.OK
-                    ElseIf alAbrir IsNot Nothing Then
-                        alAbrir(f)
-                    Else
-                        f.Close()
-                    End If
-                Next
-            End Sub
-        reloj.Start()
-        Try
-            accion()
-            Application.DoEvents()
-        Finally
-            reloj.Stop()
-            reloj.Dispose()
-        End Try
-        Return textos
-    End Function
-
     ''' <summary>Carga las órdenes; en el diálogo de bodegas elige la dada y cuenta las veces que se abrió.</summary>
     Private Shared Function Carga(oForm As frmImportarOrdenesCompra, Optional preguntas As List(Of String) = Nothing) As String
-        Con(Sub() oForm.btnCargarOrdenes.PerformClick(),
+        Durante(Sub() oForm.btnCargarOrdenes.PerformClick(),
             Sub(f)
                 Dim oBodega = CType(f, FrmSeleccionBodega)
                 preguntas?.Add(oBodega.Label1.Text & ": " & String.Join(",", oBodega.ListBox1.Items.Cast(Of String)))
                 oBodega.ListBox1.SelectedItem = "BODEGA PATIO CHILLAN"
                 oBodega.BtnAceptar.PerformClick()
-            End Sub)
+            End Sub, aceptar:=True)
         Return Filas(oForm)
     End Function
 
@@ -71,19 +40,6 @@ Public Class OrdenesPortalTests
     Private Shared Function Fila(oForm As frmImportarOrdenesCompra, nOrden As Integer) As ListViewItem
         Return oForm.ListView1.Items.Cast(Of ListViewItem).First(Function(i) CInt(i.Text) = nOrden)
     End Function
-
-    ''' <summary>Ejecuta SQL en el sustituto; un SELECT devuelve sus filas como texto "a;b|c;d".</summary>
-    Private Shared Function Sql(sQry As String) As String
-        Dim oTabla As New DataTable
-        Using oCon As New SqlClient.SqlConnection(sConexion), oDA As New SqlClient.SqlDataAdapter(sQry, oCon)
-            oDA.Fill(oTabla)
-        End Using
-        Return String.Join("|", oTabla.Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))
-    End Function
-
-    Private Shared Sub Llama(o As Object, sMetodo As String, ParamArray args() As Object)
-        o.GetType.GetMethod(sMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
-    End Sub
 
     <Fact>
     Public Sub Ordenes_CargarFiltrarProcesarExportarYAnular()
@@ -100,11 +56,11 @@ Public Class OrdenesPortalTests
             oForm.CmbSucursales.SelectedIndex = 0
 
             ' Sin órdenes marcadas avisa y no graba nada.
-            Assert.Equal({"Primero debe seleccionar las ordenes a procesar"}, Con(Sub() oForm.btnProcesar.PerformClick()))
+            Assert.Equal({"Primero debe seleccionar las ordenes a procesar"}, Durante(Sub() oForm.btnProcesar.PerformClick(), aceptar:=True))
             Fila(oForm, 2002).Checked = True
             Fila(oForm, 2003).Checked = True
             oForm.chkGrabar.Checked = True
-            Con(Sub() oForm.btnProcesar.PerformClick())
+            Durante(Sub() oForm.btnProcesar.PerformClick(), aceptar:=True)
             Assert.Equal("Procesado", Fila(oForm, 2002).SubItems(5).Text)
             Assert.Equal("Revisar", Fila(oForm, 2003).SubItems(5).Text)
             Dim sId = Sql("SELECT IDMAEEDO FROM KASIEDO WHERE LIBRO = '0000002002'")
@@ -124,7 +80,7 @@ Public Class OrdenesPortalTests
             Dim oSalida As New StringWriter, oConsola = Console.Out
             Console.SetOut(oSalida)
             Try
-                Con(Sub() oForm.btnExportar.PerformClick())
+                Durante(Sub() oForm.btnExportar.PerformClick(), aceptar:=True)
             Finally
                 Console.SetOut(oConsola)
             End Try
@@ -163,7 +119,7 @@ Public Class OrdenesPortalTests
             Sql("INSERT INTO KASIEDO (TIDO, NUDO, LIBRO) VALUES ('OCC', '0000002002', '0000002002')")
             Fila(oForm, 2002).Checked = True
             oForm.chkGrabar.Checked = True
-            Con(Sub() oForm.btnProcesar.PerformClick())
+            Durante(Sub() oForm.btnProcesar.PerformClick(), aceptar:=True)
             Assert.Equal("Procesado", Fila(oForm, 2002).SubItems(5).Text)
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM KASIEDO WHERE LIBRO = '0000002002'"))
         Finally
@@ -201,7 +157,7 @@ Public Class OrdenesPortalTests
         Try
             Carga(oForm)
             Fila(oForm, 2004).Selected = True
-            Con(Sub() Llama(oForm, "ListView1_MouseDoubleClick", oForm.ListView1, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)),
+            Durante(Sub() Llama(oForm, "ListView1_MouseDoubleClick", oForm.ListView1, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)),
                 Sub(f)
                     Dim oOC = CType(f, frmOrdenCompra)
                     vista = oOC
@@ -215,14 +171,14 @@ Public Class OrdenesPortalTests
                     ' Editar: el diálogo trae lo guardado; múltiplo 4 da 32 unidades a 3.747,50.
                     ClicDerecho()
                     Assert.False(oOC.CrearCodigoAlternativoToolStripMenuItem.Available)
-                    Con(Sub() oOC.EditarCodigoAlternativoToolStripMenuItem.PerformClick(),
+                    Durante(Sub() oOC.EditarCodigoAlternativoToolStripMenuItem.PerformClick(),
                         Sub(d)
                             Dim oCA = CType(d, FrmCodigosAlternativos)
                             Assert.Equal("PI0001 PS-10 76333333", String.Join(" ", oCA.TxtProducto.Text, oCA.TxtCodigoAlt.Text, oCA.TxtCodigoEnt.Text))
                             oCA.CBUsarMultiplo.Checked = True
                             oCA.TxtMultiplo.Text = "4"
                             oCA.BtnAceptar.PerformClick()
-                        End Sub)
+                        End Sub, aceptar:=True)
                     Assert.Equal("PI0001;76333333;True;1;4", Tabcodal())
                     Assert.Equal("32;3.747,50", Celdas(oOC).Split(";"c)(7) & ";" & Celdas(oOC).Split(";"c)(8))
 
@@ -236,39 +192,39 @@ Public Class OrdenesPortalTests
                     ' Eliminar, confirmado.
                     ClicDerecho()
                     Assert.Equal({"¿Está seguro de querer eliminar el código alternativo PS-10 para el producto LATEX BLANCO INTERIOR GALON?"},
-                                 Con(Sub() oOC.EliminarCodigoAlternativoToolStripMenuItem.PerformClick()))
+                                 Durante(Sub() oOC.EliminarCodigoAlternativoToolStripMenuItem.PerformClick(), aceptar:=True))
                     Assert.Equal("", Tabcodal())
                     Assert.Equal("PS-10;LATEX BLANCO GL;;;GL;;8;0;0,00;119.920", Celdas(oOC))
 
                     ' Crear: Enter con el producto vacío abre la búsqueda.
                     ClicDerecho()
                     Assert.True(oOC.CrearCodigoAlternativoToolStripMenuItem.Available)
-                    Con(Sub() oOC.CrearCodigoAlternativoToolStripMenuItem.PerformClick(),
+                    Durante(Sub() oOC.CrearCodigoAlternativoToolStripMenuItem.PerformClick(),
                         Sub(d)
                             Dim oCA = CType(d, FrmCodigosAlternativos)
-                            Con(Sub() Llama(oCA, "TxtProducto_KeyDown", oCA.TxtProducto, New KeyEventArgs(Keys.Enter)),
+                            Durante(Sub() Llama(oCA, "TxtProducto_KeyDown", oCA.TxtProducto, New KeyEventArgs(Keys.Enter)),
                                 Sub(b)
                                     CType(b, FrmBuscarProducto).TextBox1.Text = "latex"
                                     CType(b, FrmBuscarProducto).BtnAceptar.PerformClick()
-                                End Sub)
+                                End Sub, aceptar:=True)
                             Assert.Equal("LATEX BLANCO INTERIOR GALON", oCA.TxtDescripcion.Text)
                             oCA.BtnAceptar.PerformClick()
-                        End Sub)
+                        End Sub, aceptar:=True)
                     Assert.Equal("PI0001;76333333;False;1;1", Tabcodal())
                     Assert.Equal("PS-10;LATEX BLANCO GL;PI0001;LATEX BLANCO INTERIOR GALON;GL;GL;8;8;14.990,00;119.920", Celdas(oOC))
 
                     ' Asociar (frmAsociarCodigosAlt): otro producto para la línea, en la segunda unidad.
                     oOC.DataGridView1.CurrentCell = oOC.DataGridView1.Rows(0).Cells(0)
-                    Con(Sub() Llama(oOC, "btnCodigoAlt_Click", oOC.btnCodigoAlt, EventArgs.Empty),
+                    Durante(Sub() Llama(oOC, "btnCodigoAlt_Click", oOC.btnCodigoAlt, EventArgs.Empty),
                         Sub(d)
                             Dim oAsocia = CType(d, frmAsociarCodigosAlt)
                             oAsocia.TextBox1.Text = "esmalte"
                             oAsocia.BtnAceptar.PerformClick()
-                        End Sub)
+                        End Sub, aceptar:=True)
                     Assert.Equal("PI0001;76333333;False;1;1|PI0002;76333333;False;2;0", Tabcodal())
                     Assert.Equal("PI0002;ESMALTE SINTETICO ROJO 1/4 GALON;GL;UN;8;8", String.Join(";", Celdas(oOC).Split(";"c).Skip(2).Take(6)))
                     oOC.Close()
-                End Sub)
+                End Sub, aceptar:=True)
             Assert.NotNull(vista)
         Finally
             vista?.Close()
