@@ -84,4 +84,19 @@ Module Ayudas
         o.GetType.GetMethod(metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, args)
     End Sub
 
+    ''' <summary>Acepta el diálogo de carpeta o de archivo que abrió el programa con la ruta dada.</summary>
+    Public Function Elige(ruta As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim oDialogo As Object = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic).GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                   If TypeOf oDialogo Is FolderBrowserDialog Then
+                       oDialogo.SelectedPath = ruta
+                       f.DialogResult = DialogResult.OK
+                   Else
+                       Dim oCampos = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                       CType(GetType(FileDialog).GetField("fileNameComboBox", oCampos).GetValue(oDialogo), ComboBox).Text = ruta
+                       CType(GetType(FileDialog).GetField("openSaveButton", oCampos).GetValue(oDialogo), Button).PerformClick()
+                   End If
+               End Sub
+    End Function
+
 End Module

@@ -76,6 +76,28 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
+    Public Sub Configuracion_DatosLocalesExportadosEImportadosYPlanillaDeConversiones()
+        Conecta()
+        Dim oConf = Abre(Of frmConfiguracion)()
+        Dim sCopia = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
+        Dim bOriginal = File.ReadAllBytes(sDatosLocales)
+        oConf.TabControl1.SelectedIndex = 1
+        Durante(Sub() oConf.btnExportarTablaProveedores.PerformClick(), Elige(sCopia))
+        Assert.Equal(bOriginal, File.ReadAllBytes(sCopia))
+        File.AppendAllText(sDatosLocales, "cambio")
+        Durante(Sub() oConf.btnImportarTablaProveedores.PerformClick(), Elige(sCopia))
+        Assert.Equal(bOriginal, File.ReadAllBytes(sDatosLocales))
+
+        Dim sPlanilla = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".xls")
+        File.WriteAllText(sPlanilla, "")
+        Durante(Sub() oConf.btnExaminar.PerformClick(), Elige(sPlanilla))
+        AgregaServidor(oConf, "Norte", "gcompra")
+        oConf.btnAceptar.PerformClick()
+        Assert.Equal(sPlanilla, New cIniArray().IniGet(sArcConf, "General", "Conversiones", ""))
+        Assert.Equal(sPlanilla, Abre(Of frmConfiguracion)().txtConversiones.Text)
+    End Sub
+
+    <Fact>
     Public Sub Inicio_LeeLoGuardadoEnConfiguracionYLasBodegasIgnoradas()
         Conecta()
         Dim oConf = Abre(Of frmConfiguracion)()
@@ -215,7 +237,7 @@ Public Class ConfiguracionTests
         oCodigosAlt = New clsTablaTABCODAL With {.ConnectionString = sConexion}
         oBusqueda = New clsTablaMAEPR With {.ConnectionString = sConexion}
         oBusqueda.EjecutaQry("SELECT KOPR,NOKOPR FROM MAEPR")
-        ' El diseñador deja oculto el botón Conversiones de frmConfiguracion: la ventana se abre aquí.
+        ' frmConfiguracion abre esta ventana como diálogo con su botón Conversiones; aquí se abre directo para manejarla.
         Dim oForm = Abre(Of frmConversiones)(), g = oForm.DataGridView1
         Dim Codigos = Function() g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
         oForm.btnImportar.PerformClick()

@@ -12,21 +12,6 @@ Public Class PlanillasTests
 
     Private Shared ReadOnly Datos As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "datos"))
 
-    ''' <summary>Acepta el diálogo de carpeta o de archivo que abrió el programa con la ruta dada.</summary>
-    Private Shared Function Elige(ruta As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim oDialogo As Object = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic).GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                   If TypeOf oDialogo Is FolderBrowserDialog Then
-                       oDialogo.SelectedPath = ruta
-                       f.DialogResult = DialogResult.OK
-                   Else
-                       Dim oCampos = BindingFlags.NonPublic Or BindingFlags.Instance
-                       CType(GetType(FileDialog).GetField("fileNameComboBox", oCampos).GetValue(oDialogo), ComboBox).Text = ruta
-                       CType(GetType(FileDialog).GetField("openSaveButton", oCampos).GetValue(oDialogo), Button).PerformClick()
-                   End If
-               End Sub
-    End Function
-
     Private Shared Function CarpetaNueva() As String
         Dim sCarpeta = Path.Combine(Path.GetTempPath(), "gcompra-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(sCarpeta)
