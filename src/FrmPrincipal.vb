@@ -8,16 +8,23 @@ Public Class FrmPrincipal
         Dim Seleccion As _Seleccion
         Dim oConf As New ClsConfiguracion
         Dim oFiltro As New frmFiltrado
+        Dim oStock As New clsTablaMAEST
         oFiltro.ShowDialog()
         If cSeleccion.Count = 0 Then Exit Sub
         Cursor = Cursors.WaitCursor
         oConf.CargarConfActiva()
+        oStock.Sucursal = SucursalSeleccionada
         For Each Seleccion In cSeleccion
             If Memoria.Contains(Seleccion.Codigo) Then Memoria.Remove(Seleccion.Codigo)
             Dim oItem As New clsItemListado
             oItem.Codigo = Seleccion.Codigo
             oItem.Descripcion = Seleccion.Descripcion
-            oItem.Stock1 = Seleccion.Stock1
+            ' Stock de las bodegas de la sucursal elegida (de todas con "<Todas>"), sin las ignoradas.
+            oStock.Codigo = Seleccion.Codigo
+            oStock.EjecutaQry("SELECT KOSU, KOBO, KOPR, STFI1 FROM MAEST WITH ( NOLOCK ) WHERE KOPR = @Codigo AND (KOSU = @Sucursal OR @Sucursal = '')")
+            For Each Fila As DataRow In oStock.Datos.Rows
+                If Not BodegasIgnoradas.Contains(Fila("KOBO").Trim) Then oItem.Stock1 += Fila("STFI1")
+            Next
             oItem.Stock2 = Seleccion.Stock2
             oItem.Bloqueado = Seleccion.Bloqueado
             oItem.Pedido = Seleccion.Pedido

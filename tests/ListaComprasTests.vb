@@ -79,28 +79,37 @@ Public Class ListaComprasTests
     Public Sub ListaCompras_SeleccionOrdenYMemoria()
         Prepara()
         Dim oPrincipal = Abre(Of FrmPrincipal)()
-        Dim Selecciona = Sub(texto As String)
+        Dim Selecciona = Sub(texto As String, sucursal As String)
                              Durante(Sub() oPrincipal.mnuSeleccion.PerformClick(),
                                      Sub(f)
                                          Dim oFiltro = CType(f, frmFiltrado)
+                                         oFiltro.cmbSucursales.SelectedItem = sucursal
                                          oFiltro.TextBox1.Text = texto
                                          oFiltro.btnTodos.PerformClick()
                                          oFiltro.btnAceptar.PerformClick()
                                      End Sub)
                          End Sub
-        Selecciona("THHN")
+        ' Stock de la sucursal elegida, sin la bodega 04 que se ignora.
+        Sql("INSERT INTO MAEST (EMPRESA, KOSU, KOBO, KOPR, STFI1) VALUES ('01', 'CH', '04', 'EL0002', 1000)")
+        BodegasIgnoradas.Add("04")
+        Try
+            Selecciona("THHN", "CASA MATRIZ CHILLAN")
+        Finally
+            BodegasIgnoradas.Clear()
+            Sql("DELETE FROM MAEST WHERE KOBO = '04'")
+        End Try
         Dim oLista = oPrincipal.ListView1
         Assert.Equal("EL0001,EL0002", Codigos(oLista))
         Assert.Equal(18, oLista.Columns.Count)
         Assert.Equal(Format(Today, "MM-yyyy"), oLista.Columns(15).Text)
-        Dim Vendido = Sql("SELECT SUM(CAPRCO1) FROM MAEDDO WHERE TIDO IN ('BLV','FCV') AND KOPRCT = 'EL0002' AND FEEMLI >= @p0",
+        Dim Vendido = Sql("SELECT SUM(CAPRCO1) FROM MAEDDO WHERE TIDO IN ('BLV','FCV') AND KOPRCT = 'EL0002' AND SULIDO = 'CH' AND FEEMLI >= @p0",
                           DateSerial(Today.Year, Today.Month, 1))
         Assert.Equal(Format(If(Vendido = "", 0, CDbl(Vendido)), "#,##0"), oLista.Items(1).SubItems(15).Text)
         Dim oItem As clsItemListado = Memoria("EL0002")
-        Assert.Equal(CDbl(Sql("SELECT STFI1 FROM MAEPR WHERE KOPR = 'EL0002'")), oItem.Stock1)
+        Assert.Equal(CDbl(Sql("SELECT STFI1 FROM MAEST WHERE KOPR = 'EL0002' AND KOBO = '01'")), oItem.Stock1)
 
         ' Una selección posterior se suma a la lista.
-        Selecciona("MARTILLO")
+        Selecciona("MARTILLO", "<Todas>")
         Assert.Equal("EL0001,EL0002,FE0001", Codigos(oLista))
 
         ' Ordenar por stock: primero ascendente, al repetir descendente.
