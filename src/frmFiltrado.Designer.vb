@@ -325,7 +325,6 @@ Partial Class frmFiltrado
         Me.Label6.Size = New System.Drawing.Size(59, 13)
         Me.Label6.TabIndex = 78
         Me.Label6.Text = "Proveedor:"
-        Me.Label6.Visible = False
         '
         'cmbProveedor
         '
@@ -338,7 +337,6 @@ Partial Class frmFiltrado
         Me.cmbProveedor.Size = New System.Drawing.Size(206, 21)
         Me.cmbProveedor.Sorted = True
         Me.cmbProveedor.TabIndex = 77
-        Me.cmbProveedor.Visible = False
         '
         'btnAsignarProveedor
         '
