@@ -151,6 +151,22 @@ Public Class frmConversiones
                 ' The row just added sits at NewRowIndex - 1 because the blank new row always
                 ' stays last. Its Tag holds the same key that Buscar uses.
                 DataGridView1.Rows(DataGridView1.NewRowIndex - 1).Tag = BusquedaAlternativo.CodAlt + BusquedaAlternativo.Entidad
+
+                ' Stored as the import stores a conversion, unless one exists for this code and supplier.
+                If oTablaConversiones.Buscar(BusquedaAlternativo.CodAlt + BusquedaAlternativo.Entidad) = 0 Then
+                    With oTablaConversiones
+                        .NuevoRegistro()
+                        .ID = BusquedaAlternativo.CodAlt + BusquedaAlternativo.Entidad
+                        .CODIGO = BusquedaAlternativo.Codigo
+                        .CODIGOALT = BusquedaAlternativo.CodAlt
+                        .DESCRIPCIONIXLERO = BusquedaAlternativo.DescAlt
+                        .ENTIDAD = BusquedaAlternativo.Entidad
+                        .DESCRIPCION = BusquedaAlternativo.Descripcion
+                        .IXLERO = BusquedaAlternativo.Ixlero
+                        .RANDOM = BusquedaAlternativo.Random
+                        .Agregar()
+                    End With
+                End If
             End If
 
 

@@ -265,13 +265,23 @@ Public Class ConfiguracionTests
         Assert.Equal("CABLE THHN 14AWG 100M", g(1, g.NewRowIndex - 1).Value)
         Assert.Equal("EL0002", g(3, g.NewRowIndex - 1).Value)
         Assert.Equal("CABLE THHN 14 AWG ROLLO 100 MT", g(4, g.NewRowIndex - 1).Value)
+        ' El código elegido queda guardado y su factor se edita como el de los importados.
+        g.CurrentCell = g(5, g.NewRowIndex - 1)
+        g.BeginEdit(True)
+        g.EditingControl.Text = "3"
+        g.CurrentCell = g(6, g.NewRowIndex - 1)
         oForm.btnAceptar.PerformClick()
         Dim oLocal As New clsTablaTablaConversiones
         oLocal.RecargaDatosTabla()
         Assert.Equal(1, oLocal.Buscar("P-100276111111"))
         Assert.Equal(12.0, oLocal.IXLERO)
-        Assert.Equal(0, oLocal.Buscar("E-50276222222"))
-        Assert.Equal(oCodigosAlt.Count - 1, oLocal.Count)
+        Assert.Equal(1, oLocal.Buscar("E-50276222222"))
+        Assert.Equal(3.0, oLocal.IXLERO)
+        Assert.Equal(oCodigosAlt.Count, oLocal.Count)
+        oForm = Abre(Of frmConversiones)()
+        g = oForm.DataGridView1
+        Assert.Contains("E-502", Codigos())
+        oForm.Close()
     End Sub
 
 End Class
