@@ -38,11 +38,11 @@ Public Class ClsConsultaSaldo
 
     Private resto As Integer = 0
     ''' <summary>
-    ''' Every branch sets the connector back to " AND ", because the base text already carries a
-    ''' WHERE.
+    ''' Branches that keep the base WHERE set the connector to " AND "; branches that drop it set
+    ''' " WHERE ".
     ''' </summary>
     Private conectorSelect As String = " AND "
-    Private sGeneralQry As String = "SELECT SUM(CAPRCO1) FROM MAEDDO"
+    Private sGeneralQry As String = "SELECT SUM(CAPRCO1) as STFI1 FROM MAEDDO"
 #End Region
 
 #Region "CONSTRUCTOR"
@@ -92,8 +92,7 @@ Public Class ClsConsultaSaldo
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        ' Afterwards Datos is empty and Count returns 0, while Indice keeps its old value.
-        Datos.Clear()
+        ' Afterwards Datos keeps its rows and Indice keeps its old value.
     End Sub
 
     'Indica el número de filas o registros seleccionado en el data adapter
@@ -343,7 +342,8 @@ Public Class ClsConsultaSaldo
             ' The text is rebuilt from scratch on every assignment, so the last TipoQry set
             ' decides what RecargaDatosTabla runs. For example, 97 = 64 + 32 + 1 gives the BLV/FCV
             ' filter, then KOPRCT = @Codigo, SULIDO = @Sucursal and the date range.
-            sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) as STF1 FROM MAEDDO WHERE MAEDDO.TIDO IN('BLV','FCV')"
+            sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) as STFI1 FROM MAEDDO WHERE MAEDDO.TIDO IN('BLV','FCV')"
+            conectorSelect = " AND "
             If resto \ 64 = 1 Then
                 resto -= 64
                 sGeneralQry = sGeneralQry + conectorSelect + "MAEDDO.KOPRCT = @Codigo"
@@ -358,23 +358,23 @@ Public Class ClsConsultaSaldo
             ' WHERE. This discards the document-type, code and branch conditions added above.
             If resto \ 16 = 1 Then
                 resto -= 16
-                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) FROM MAEDDO"
-                conectorSelect = " AND "
+                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) as STFI1 FROM MAEDDO"
+                conectorSelect = " WHERE "
             End If
             If resto \ 8 = 1 Then
                 resto -= 8
-                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) FROM MAEDDO"
-                conectorSelect = " AND "
+                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) as STFI1 FROM MAEDDO"
+                conectorSelect = " WHERE "
             End If
             If resto \ 4 = 1 Then
                 resto -= 4
-                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) FROM MAEDDO"
-                conectorSelect = " AND "
+                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) as STFI1 FROM MAEDDO"
+                conectorSelect = " WHERE "
             End If
             If resto \ 2 = 1 Then
                 resto -= 2
-                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) FROM MAEDDO"
-                conectorSelect = " AND "
+                sGeneralQry = "SELECT SUM(MAEDDO.CAPRCO1) as STFI1 FROM MAEDDO"
+                conectorSelect = " WHERE "
             End If
             ' Once the higher bits are subtracted, only 0 or 1 can remain here for TipoQry between
             ' 0 and 127.
@@ -596,15 +596,15 @@ Public Class ClsConsultaSaldo
             MsgBox(ex.Message)
             lcl_RegEliminados = 0
         End Try
+        oCom.Dispose()
+        oCon.Close()
 
         'SELECCIONA EL REGISTRO EN EL DATASET Y EL DATATABLE
         Dim lcl_DatosFilas() As System.Data.DataRow
         ' The first local match is removed whatever the database delete returned.
         lcl_DatosFilas = Datos.Select("STFI1 = '" & CorrigeDecimal(lcl_STFI1) & "'")
-        'ELIMINA EL REGISTRO EN EL DATASET Y EL DATATABLE y cierra el oCom
+        'ELIMINA EL REGISTRO EN EL DATASET Y EL DATATABLE
         Datos.Rows.Remove(lcl_DatosFilas(0))
-        oCom.Dispose()
-        oCon.Close()
         'RETORNA EL NÚMERO DE REGISTROS ELIMINADOS
         Return lcl_RegEliminados
     End Function
@@ -821,6 +821,7 @@ Public Class ClsConsultaSaldo
 1:
         '	popula a tabela
         Datos.Clear()
+        Datos.Columns.Clear()
         ' Label 1 above is the restart point for the On Error GoTo 1 below, so every failed Fill
         ' clears Datos and runs these waits again.
         Do While oCon.State = ConnectionState.Executing
@@ -863,6 +864,7 @@ Public Class ClsConsultaSaldo
         ' the column alias in the query text does not matter.
         If IsDBNull(Datos.Rows(0).Item(0)) Then STFI1 = 0 Else STFI1 = CDbl(Datos.Rows(0).Item(0))
         lcl_DataAdapter.Dispose()
+        oCon.Close()
         ' The sum query yields one row, so the index lands on 0.
         If Datos.Rows.Count > 0 Then
             lcl_Indice = 0
