@@ -69,18 +69,21 @@ Public Class ClsUsuario
             End If
             .MoveFirst()
             _Modalidades.Clear()
-            iRet = .Count
+            iRet = 0
             _Codigo = .KOFU
             _Nombre = .NOKOFU.Trim
             _Modalidad = .PRED
             .MoveFirst()
             Do While Not .EOF
-                ModalidadTmp = New ClsModalidadUsuario() With {.Modalidad = RsTmp.MODALIDAD, .Sucursal = RsTmp.SUCURSAL, .NombreSucursal = RsTmp.NSUCURSAL, .Bodega = RsTmp.BODEGA}
-                _Modalidades.Add(ModalidadTmp)
-                If ModalidadTmp.Modalidad = _Modalidad Then
-                    _Sucursal = ModalidadTmp.Sucursal
-                    _NombreSucursal = ModalidadTmp.NombreSucursal
-                    _Bodega = ModalidadTmp.Bodega
+                If .KOFU = _Codigo Then
+                    iRet += 1
+                    ModalidadTmp = New ClsModalidadUsuario() With {.Modalidad = RsTmp.MODALIDAD, .Sucursal = RsTmp.SUCURSAL, .NombreSucursal = RsTmp.NSUCURSAL, .Bodega = RsTmp.BODEGA}
+                    _Modalidades.Add(ModalidadTmp)
+                    If ModalidadTmp.Modalidad = _Modalidad Then
+                        _Sucursal = ModalidadTmp.Sucursal
+                        _NombreSucursal = ModalidadTmp.NombreSucursal
+                        _Bodega = ModalidadTmp.Bodega
+                    End If
                 End If
                 .MoveNext()
             Loop
