@@ -186,6 +186,7 @@ Public Class FrmCodigosAlternativos
     Private Sub TxtProducto_TabStopChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtProducto.TabStopChanged
     End Sub
     Private Sub TxtProducto_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtProducto.TextChanged
+        If Not interno Then Cargado = False
     End Sub
 
 
