@@ -21,7 +21,7 @@ Public Class FrmComprasDelPeriodo
             "DECLARE @IDMAEDDO FLOAT, @TIDO NVARCHAR(3), @NUDO NVARCHAR(10),@ENTIDAD NVARCHAR(15),@CODIGO NVARCHAR(15) " & _
             "INSERT INTO @TABLA SELECT IDMAEDDO,TIDO,NUDO,(CASE COALESCE(ENDOFI,' ') WHEN ' ' THEN ENDO ELSE ENDOFI END) AS ENTIDAD,' ',KOPRCT,VANELI,VAIVLI,VABRLI,TIDOPA,NUDOPA FROM MAEDDO WHERE FEEMLI BETWEEN @FINI AND @FFIN AND TIDO IN('FCC','GRC') AND TIPR='FPN' " & _
             "SET @FFIN=DATEADD(DAY,-1,@FINI) " & _
-            "SET @FINI=DATEADD(MONTH,1,@FINI) " & _
+            "SET @FINI=DATEADD(MONTH,-1,@FINI) " & _
             "INSERT INTO @ANTERIOR SELECT IDMAEDDO,TIDO,NUDO,(CASE COALESCE(ENDOFI,' ') WHEN ' ' THEN ENDO ELSE ENDOFI END) AS ENTIDAD,' ',KOPRCT,VANELI,VAIVLI,VABRLI,TIDOPA,NUDOPA FROM MAEDDO WHERE FEEMLI BETWEEN @FINI AND @FFIN AND TIDO IN('FCC') AND TIPR='FPN' " & _
             "DECLARE MICURSOR CURSOR " & _
             "FOR SELECT IDMAEDDO,TIDO,NUDO,ENTIDAD,KOPRCT FROM @TABLA " & _
@@ -48,16 +48,20 @@ Public Class FrmComprasDelPeriodo
             Detalle.MoveNext()
         End While
         ' Totals are summed from the per-supplier rows already fetched, not from a separate query.
-        Me.DataGridView2.Rows(0).Cells(2).Value = FormatNumber(Detalle.Datos.Compute("SUM(NETO)", ""), 2, TriState.True)
-        Me.DataGridView2.Rows(0).Cells(3).Value = FormatNumber(Detalle.Datos.Compute("SUM(IVA)", ""), 2, TriState.True)
-        Me.DataGridView2.Rows(0).Cells(4).Value = FormatNumber(Detalle.Datos.Compute("SUM(BRUTO)", ""), 2, TriState.True)
+        Me.DataGridView2.Rows(0).Cells(2).Value = FormatNumber(TotalColumna(Detalle.Datos.Compute("SUM(NETO)", "")), 2, TriState.True)
+        Me.DataGridView2.Rows(0).Cells(3).Value = FormatNumber(TotalColumna(Detalle.Datos.Compute("SUM(IVA)", "")), 2, TriState.True)
+        Me.DataGridView2.Rows(0).Cells(4).Value = FormatNumber(TotalColumna(Detalle.Datos.Compute("SUM(BRUTO)", "")), 2, TriState.True)
 
     End Sub
 
+    Private Function TotalColumna(ByVal Valor As Object) As Object
+        If IsDBNull(Valor) Then Return 0
+        Return Valor
+    End Function
+
     Private Sub FrmComprasDelPeriodo_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
-        ' Start defaults to day 1 of the end picker's month; the string is converted with the
-        ' current culture.
-        Me.DTDesde.Value = "01-" & Format(Me.DTHasta.Value.Month, "00") & "-" & Me.DTHasta.Value.Year.ToString
+        ' Start defaults to day 1 of the end picker's month.
+        Me.DTDesde.Value = New Date(Me.DTHasta.Value.Year, Me.DTHasta.Value.Month, 1)
         ' This row must exist before the first Generar, because the totals are written into
         ' Rows(0) cells 2 to 4.
         Me.DataGridView2.Rows.Add("", "TOTALES:", 0, 0, 0)
