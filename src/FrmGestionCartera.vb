@@ -47,7 +47,7 @@ Public Class FrmGestionCartera
     Private Sub GrabaValorMeta(ByVal vMonth As Integer, ByVal vYear As Integer, ByVal Meta As Double)
         Dim Ini As New cIniArray
         If Not File.Exists(Combine(sDatosUsuario, "Metas.dat")) Then
-            File.CreateText(Combine(sDatosUsuario, "Metas.dat"))
+            File.CreateText(Combine(sDatosUsuario, "Metas.dat")).Close()
         End If
         Ini.IniWrite(Combine(sDatosUsuario, "Metas.dat"), vYear.ToString, vMonth.ToString, Meta.ToString())
     End Sub
@@ -62,7 +62,7 @@ Public Class FrmGestionCartera
         If File.Exists(Combine(sDatosUsuario, "Metas.dat")) Then
             ValorMeta = Ini.IniGet(Combine(sDatosUsuario, "Metas.dat"), vYear.ToString, vMonth.ToString, "0")
         Else
-            File.CreateText(Combine(sDatosUsuario, "Metas.dat"))
+            File.CreateText(Combine(sDatosUsuario, "Metas.dat")).Close()
         End If
 
         Return ValorMeta
@@ -360,7 +360,7 @@ Public Class FrmGestionCartera
                         "DECLARE @IDMAEDDO FLOAT, @TIDO NVARCHAR(3), @NUDO NVARCHAR(10),@ENTIDAD NVARCHAR(15),@CODIGO NVARCHAR(15) " & _
                         "INSERT INTO @TABLA SELECT IDMAEDDO,TIDO,NUDO,(CASE COALESCE(ENDOFI,' ') WHEN ' ' THEN ENDO ELSE ENDOFI END) AS ENTIDAD,' ',KOPRCT,VANELI,VAIVLI,VABRLI,TIDOPA,NUDOPA FROM MAEDDO WHERE FEEMLI BETWEEN @FINI AND @FFIN AND TIDO IN('FCC','GRC') AND TIPR='FPN' " & _
                         "SET @FFIN=DATEADD(DAY,-1,@FINI) " & _
-                        "SET @FINI=DATEADD(MONTH,1,@FINI) " & _
+                        "SET @FINI=DATEADD(MONTH,-1,@FINI) " & _
                         "INSERT INTO @ANTERIOR SELECT IDMAEDDO,TIDO,NUDO,(CASE COALESCE(ENDOFI,' ') WHEN ' ' THEN ENDO ELSE ENDOFI END) AS ENTIDAD,' ',KOPRCT,VANELI,VAIVLI,VABRLI,TIDOPA,NUDOPA FROM MAEDDO WHERE FEEMLI BETWEEN @FINI AND @FFIN AND TIDO IN('FCC') AND TIPR='FPN' " & _
                         "DECLARE MICURSOR CURSOR FOR SELECT IDMAEDDO,TIDO,NUDO,ENTIDAD,KOPRCT FROM @TABLA OPEN MICURSOR FETCH MICURSOR INTO @IDMAEDDO,@TIDO,@NUDO,@ENTIDAD,@CODIGO WHILE @@FETCH_STATUS=0 " & _
                         "BEGIN IF @TIDO='GRC' BEGIN IF (SELECT COUNT(NUDO) FROM @TABLA WHERE TIPADRE='GRC' AND NUPADRE =@NUDO AND KOPRCT=@CODIGO AND ENTIDAD=@ENTIDAD)>0 DELETE FROM @TABLA WHERE IDMAEDDO=@IDMAEDDO " & _
@@ -383,10 +383,11 @@ Public Class FrmGestionCartera
             tDocumentos.EjecutaQry("SELECT SUM(VANEDO) FROM MAEEDO WHERE TIDO='GRC' AND FEEMDO BETWEEN {d '" & CmbAnos.Text & "-" & Format(Mes, "00") & "-01'} AND {d '" & CmbAnos.Text & "-" & Format(Mes, "00") & "-" & UltDiaMes(Mes, CmbAnos.Text).ToString & "'}")
             ' VCompra is the net sum of the lines left after the removal in the big query on
             ' tTabla, not of tDocumentos.
-            Dim VCompra As Double = .Datos.Compute("SUM(NETO)", "")
+            Dim VCompra As Double = 0
 
             ' If a step in this block fails, the Compras bar keeps whatever it had before.
             Try
+                VCompra = .Datos.Compute("SUM(NETO)", "")
 
                 Chart1.Series(2).Points(0).YValues(0) = FormatNumber(VCompra / 1000000, 0, TriState.True, TriState.UseDefault, TriState.UseDefault)
                 Chart1.Series(2).Points(0).Label = FormatNumber(VCompra / 1000000, 0, TriState.True, TriState.UseDefault, TriState.UseDefault)
