@@ -23,6 +23,7 @@ Public Class FrmIgnorarBodegas
             lvwItem.Text = clsTBodega.NOKOBO.Trim
             ' The code goes in Tag because confirming reads codes, not the shown names.
             lvwItem.Tag = clsTBodega.KOBO.Trim
+            lvwItem.Checked = Array.IndexOf(("" & My.Settings.IgnorarBodegas).Split(","c), clsTBodega.KOBO.Trim) >= 0
             ' Positions the branch table on this warehouse's branch before its name is read.
             clsTSucursal.Buscar(clsTBodega.KOSU.Trim, "KOSU")
             lvwSubitem = lvwItem.SubItems.Add(clsTSucursal.NOKOSU.Trim)
