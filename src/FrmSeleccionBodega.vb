@@ -5,6 +5,7 @@ Public Class FrmSeleccionBodega
     End Sub
 
     Private Sub BtnAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAceptar.Click
+        If ListBox1.SelectedItem Is Nothing Then Exit Sub
         Me.DialogResult = Windows.Forms.DialogResult.OK
 
         With New clsTablaTABBO
