@@ -122,7 +122,7 @@ Module ModuloGeneral
             cTablaMAEDDO.EjecutaQry("SELECT * FROM MAEDDO WHERE IDMAEEDO = " & cTablaMAEEDO.IDMAEEDO.ToString & _
                                    " ORDER BY NULIDO")
             cTablaMAEDDO.MoveFirst()
-            ReDim cOrdenCompra.Lineas(cTablaMAEDDO.Count)
+            ReDim cOrdenCompra.Lineas(cTablaMAEDDO.Count - 1)
             nCorrelativo = 0
             Do While Not cTablaMAEDDO.EOF
                 Dim cLineaOrdenCompra As _DetalleOrdenCompra = New _DetalleOrdenCompra
@@ -229,7 +229,7 @@ Module ModuloGeneral
         Dim vTiempo As Integer = 0
 
         nSum = 0
-        dDateInitial = "28-" & vMes.ToString & "-" & vAno.ToString
+        dDateInitial = New Date(vAno, vMes, 28)
         dDateVar = dDateInitial
 
         Do While dDateVar.Month = dDateInitial.Month
