@@ -341,7 +341,12 @@ Public Class clsItemListado
         Dim hoy As Date = Today
         Dim desde As Date = DateAdd(DateInterval.Month, Meses * -1, hoy)
 
-        Dim Suma As Double = oDatos.Compute("SUM(CAPRCO1)", "FEEMLI >= #" & Format(desde, "M-d-yyy") & "# AND FEEMLI <= #" & hoy.Year.ToString & "-" & hoy.Month.ToString & "-" & hoy.Day.ToString & "#")
+        Dim Resultado As Object = oDatos.Compute("SUM(CAPRCO1)", "FEEMLI >= #" & Format(desde, "M-d-yyy") & "# AND FEEMLI <= #" & hoy.Year.ToString & "-" & hoy.Month.ToString & "-" & hoy.Day.ToString & "#")
+        If IsDBNull(Resultado) Then
+            Me.Media = 0
+            Exit Sub
+        End If
+        Dim Suma As Double = Resultado
         Me.Media = Suma / _Dias * 30
     End Sub
 
