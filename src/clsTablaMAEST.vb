@@ -142,7 +142,7 @@ Public Class clsTablaMAEST
         lcl_STFI1 = IIf(IsDBNull(Datos.Rows(vIndice)("STFI1")), 0, Datos.Rows(vIndice)("STFI1"))
         lcl_STDV1 = IIf(IsDBNull(Datos.Rows(vIndice)("STDV1")), 0, Datos.Rows(vIndice)("STDV1"))
         lcl_STOCNV1 = IIf(IsDBNull(Datos.Rows(vIndice)("STOCNV1")), 0, Datos.Rows(vIndice)("STOCNV1"))
-        lcl_STOCNV1C = IIf(IsDBNull(Datos.Rows(vIndice)("STOCNV1C")), 0, Datos.Rows(vIndice)("STOCNV1C"))
+        If Datos.Columns.Contains("STOCNV1C") Then lcl_STOCNV1C = IIf(IsDBNull(Datos.Rows(vIndice)("STOCNV1C")), 0, Datos.Rows(vIndice)("STOCNV1C"))
     End Sub
     Sub MoveNext()
         ' At the last row, EOF is set and the index stays put. With no rows, -1 >= -1 also gives
@@ -609,11 +609,9 @@ Public Class clsTablaMAEST
         End Get
         Set(ByVal value As String)
             lcl_ProveedorDeDatos = value
-            Dim oConStrBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder
-            oConStrBuilder.DataSource = lcl_DireccionDatos
-            oConStrBuilder.Provider = lcl_ProveedorDeDatos
-            ' The string is rebuilt from DataSource and Provider alone, so any other keywords in
-            ' the previous connection string are dropped. DireccionDatos behaves the same way.
+            ' SqlClient takes no provider keyword, so the value is only stored and the other
+            ' keywords of the previous connection string are kept. DireccionDatos keeps them too.
+            Dim oConStrBuilder As New SqlClient.SqlConnectionStringBuilder(lcl_ConnectionString)
             lcl_ConnectionString = oConStrBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -624,9 +622,8 @@ Public Class clsTablaMAEST
         End Get
         Set(ByVal value As String)
             lcl_DireccionDatos = value
-            Dim oConStrBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder
+            Dim oConStrBuilder As New SqlClient.SqlConnectionStringBuilder(lcl_ConnectionString)
             oConStrBuilder.DataSource = lcl_DireccionDatos
-            oConStrBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oConStrBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -748,10 +745,13 @@ Public Class clsTablaMAEST
 		End Try
 		oCmd.Dispose()
 		oCon.Close()
-		' An empty table is reread from the database, which brings in the new row, and the cursor
-		' goes to the first row. Otherwise the row is appended in memory without rereading.
+		' When the insert did not run, Datos is left as it was.
+		If i = 0 Then Return i
+		' An empty table, or one loaded by RecargaDatosTabla without the EMPRESA column, is reread
+		' from the database, which brings in the new row, and the cursor goes to the first row.
+		' Otherwise the row is appended in memory without rereading.
 		' lcl_Nuevo is reset only in that second branch.
-		If Datos.Rows.Count = 0 Then
+		If Datos.Rows.Count = 0 OrElse Not Datos.Columns.Contains("EMPRESA") Then
             RecargaDatosTabla()
             MoveFirst()
 		Else
