@@ -101,7 +101,7 @@ Public Class clsTablaProveedorAtencion
     Public Sub CargaDatos(ByVal vIndice As Integer)
         ' Fields are blanked first, so an early exit on an empty table leaves all three as "".
         LimpiaDatos()
-        If Datos.Rows.Count = 0 Or vIndice > Datos.Rows.Count Then
+        If Datos.Rows.Count = 0 Or vIndice >= Datos.Rows.Count Then
             Exit Sub
         End If
         ' The column checks let this work after EjecutaQry loads a SELECT with only some columns.
@@ -248,7 +248,7 @@ Public Class clsTablaProveedorAtencion
     Public Function Buscar(ByVal sValorClave As String) As Integer
         ' Loads the first match into the fields and returns the number of matches. The index, BOF
         ' and EOF are not moved. When there is no match, the fields keep their previous values.
-        Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & sValorClave & "'")
+        Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & Replace(sValorClave, "'", "''") & "'")
         Dim iCountRegistros As Integer = MiFiltro.Count
         If iCountRegistros > 0 Then CargaDatos(Datos.Rows.IndexOf(MiFiltro(0)))
         Return iCountRegistros
@@ -306,6 +306,7 @@ Public Class clsTablaProveedorAtencion
             .Dispose()
         End With
         oCon.Close()
+        If iRet = 0 Then Return iRet
         ' An empty Datos may not have its columns yet, so the first insert reloads from the
         ' database instead of building a row with NewRow.
         If Datos.Rows.Count = 0 Then 'Fue el primer registro almacenado
@@ -345,9 +346,10 @@ Public Class clsTablaProveedorAtencion
             .Dispose()
         End With
         oCon.Close()
+        If iRet = 0 Then Return iRet
         ' Mirrors the update into the cached row and accepts it, so Datos holds no pending
         ' changes. MiFiltro(0) throws if no cached row has this code.
-        Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & lcl_CODIGO & "'")
+        Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
         With MiFiltro(0)
             .BeginEdit()
             .Item("CODIGO") = lcl_CODIGO
@@ -371,8 +373,8 @@ Public Class clsTablaProveedorAtencion
                 MsgBox(ex.Message)
                 iRet = 0
             End Try
-            Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & lcl_CODIGO & "'")
-            Datos.Rows.Remove(MiFiltro(0))
+            Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
+            If iRet > 0 AndAlso MiFiltro.Length > 0 Then Datos.Rows.Remove(MiFiltro(0))
             .Dispose()
         End With
         oCon.Close()
@@ -428,6 +430,7 @@ Public Class clsTablaProveedorAtencion
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oDAT.SelectCommand.Parameters.Clear()
         oDAT.Dispose()
         oCon.Close()
         Return RegistrosAfectados
