@@ -87,7 +87,6 @@ Public Class clsTablaQUERYConsultaSaldo
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     ''' <summary>
@@ -480,17 +479,21 @@ Public Class clsTablaQUERYConsultaSaldo
         oCon.Open()
         Dim dAdap As New SqlClient.SqlDataAdapter("", oCon)
         Dim dRows() As DataRow
-        ' Text fields go as parameters, with Nothing sent as "". Numeric fields are written into
+        ' Text fields and the date go as parameters, with Nothing text sent as "". Numeric fields are written into
         ' the statement through CorrigeDecimal so they carry a decimal point.
-        dAdap.UpdateCommand = New SqlClient.SqlCommand("UPDATE QUERY SET QUERY.IDMAEDDO = " & Me.lcl_IDMAEDDO.ToString & ", QUERY.TIPO = @TIPO, QUERY.NUMERO = @NUMERO, QUERY.CODIGO = @CODIGO, QUERY.CANTIDAD = " & CorrigeDecimal(Me.lcl_CANTIDAD) & ", QUERY.ENTREGADA = " & CorrigeDecimal(Me.lcl_ENTREGADA) & ", QUERY.COMPROMETIDA = " & CorrigeDecimal(Me.lcl_COMPROMETIDA) & ", QUERY.FECHA = #" & Me.lcl_FECHA.ToString("HH:mm") & "#, QUERY.MOVIMIENTO = " & CorrigeDecimal(Me.lcl_MOVIMIENTO) & ", QUERY.SALDO = " & CorrigeDecimal(Me.lcl_SALDO) & " WHERE QUERY.IDMAEDDO = " & Me.lcl_IDMAEDDO.ToString & "", oCon)
+        dAdap.UpdateCommand = New SqlClient.SqlCommand("UPDATE QUERY SET QUERY.IDMAEDDO = " & Me.lcl_IDMAEDDO.ToString & ", QUERY.TIPO = @TIPO, QUERY.NUMERO = @NUMERO, QUERY.CODIGO = @CODIGO, QUERY.CANTIDAD = " & CorrigeDecimal(Me.lcl_CANTIDAD) & ", QUERY.ENTREGADA = " & CorrigeDecimal(Me.lcl_ENTREGADA) & ", QUERY.COMPROMETIDA = " & CorrigeDecimal(Me.lcl_COMPROMETIDA) & ", QUERY.FECHA = @FECHA, QUERY.MOVIMIENTO = " & CorrigeDecimal(Me.lcl_MOVIMIENTO) & ", QUERY.SALDO = " & CorrigeDecimal(Me.lcl_SALDO) & " WHERE QUERY.IDMAEDDO = " & Me.lcl_IDMAEDDO.ToString & "", oCon)
         dAdap.UpdateCommand.Parameters.AddWithValue("@TIPO", If(Me.lcl_TIPO, ""))
         dAdap.UpdateCommand.Parameters.AddWithValue("@NUMERO", If(Me.lcl_NUMERO, ""))
         dAdap.UpdateCommand.Parameters.AddWithValue("@CODIGO", If(Me.lcl_CODIGO, ""))
+        dAdap.UpdateCommand.Parameters.AddWithValue("@FECHA", Me.lcl_FECHA)
         Try
             vResp = dAdap.UpdateCommand.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox(ex.Message)
             vResp = 0
+            dAdap.Dispose()
+            oCon.Close()
+            Return vResp
         End Try
         dAdap.Dispose()
         oCon.Close()
@@ -523,6 +526,9 @@ Public Class clsTablaQUERYConsultaSaldo
         Catch ex As Exception
             MsgBox(ex.Message)
             vResp = 0
+            dAdap.Dispose()
+            oCon.Close()
+            Return vResp
         End Try
         ' The current IDMAEDDO must exist in Datos, or dRows(0) throws.
         dRows = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
@@ -599,6 +605,7 @@ Public Class clsTablaQUERYConsultaSaldo
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oAdap.SelectCommand.Parameters.Clear()
         oAdap.Dispose()
         oCon.Close()
         Return vResp
