@@ -40,7 +40,6 @@ Public Class clsTablaQUERYLOGIN
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     ReadOnly Property Count() As Integer
@@ -332,7 +331,7 @@ Public Class clsTablaQUERYLOGIN
 
         ' The field name is wrapped in brackets so names with spaces work in the filter
         ' expression.
-        rResult = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        rResult = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         rCantidadRegistros = rResult.Count
         If rCantidadRegistros > 0 Then CargaDatos(Datos.Rows.IndexOf(rResult(0)))
         Buscar = rCantidadRegistros
@@ -365,7 +364,7 @@ Public Class clsTablaQUERYLOGIN
         Dim rCantidadRegistros As Integer
 
 
-        rResult = Datos.Select("[" & sCampo & "] = " & dValorClave)
+        rResult = Datos.Select("[" & sCampo & "] = " & CorrigeDecimal(dValorClave))
         rCantidadRegistros = rResult.Count
         If rCantidadRegistros > 0 Then CargaDatos(Datos.Rows.IndexOf(rResult(0)))
         Buscar = rCantidadRegistros
@@ -454,10 +453,10 @@ Public Class clsTablaQUERYLOGIN
 
         ' The cached row is removed whatever the delete returned. The key must still be present in
         ' Datos.
-        Dim dr() As DataRow = Datos.Select("KOFU = '" & Replace(lcl_KOFU, "'", "''") & "'")
-        Datos.Rows.Remove(dr(0))
         oCmd.Dispose()
         oCon.Close()
+        Dim dr() As DataRow = Datos.Select("KOFU = '" & Replace(lcl_KOFU, "'", "''") & "'")
+        Datos.Rows.Remove(dr(0))
         Eliminar = rResult
     End Function
 
@@ -518,6 +517,7 @@ Public Class clsTablaQUERYLOGIN
                 End Try
         End Select
 
+        objCmd.SelectCommand.Parameters.Clear()
         objCmd.Dispose()
         oCon.Close()
         EjecutaQry = rResult
