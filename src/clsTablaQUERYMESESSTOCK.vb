@@ -159,13 +159,13 @@ Public Class clsTablaQUERYMESESSTOCK
         If Datos.Columns.Contains("VALOR") Then _
             lcl_VALOR = IIf(IsDBNull(Datos.Rows(vIndice).Item("VALOR")), 0, Datos.Rows(vIndice).Item("VALOR"))
         If Datos.Columns.Contains("SUPERFAMILIA") Then _
-            lcl_Superfamilia = IIf(IsDBNull(Datos.Rows(vIndice).Item("SUPERFAMILIA")), 0, Datos.Rows(vIndice).Item("SUPERFAMILIA"))
+            lcl_Superfamilia = IIf(IsDBNull(Datos.Rows(vIndice).Item("SUPERFAMILIA")), "", Datos.Rows(vIndice).Item("SUPERFAMILIA"))
         If Datos.Columns.Contains("FAMILIA") Then _
-            lcl_Familia = IIf(IsDBNull(Datos.Rows(vIndice).Item("FAMILIA")), 0, Datos.Rows(vIndice).Item("FAMILIA"))
+            lcl_Familia = IIf(IsDBNull(Datos.Rows(vIndice).Item("FAMILIA")), "", Datos.Rows(vIndice).Item("FAMILIA"))
         If Datos.Columns.Contains("SUBFAMILIA") Then _
-            lcl_SubFamilia = IIf(IsDBNull(Datos.Rows(vIndice).Item("SUBFAMILIA")), 0, Datos.Rows(vIndice).Item("SUBFAMILIA"))
+            lcl_SubFamilia = IIf(IsDBNull(Datos.Rows(vIndice).Item("SUBFAMILIA")), "", Datos.Rows(vIndice).Item("SUBFAMILIA"))
         If Datos.Columns.Contains("MARCA") Then _
-            lcl_Marca = IIf(IsDBNull(Datos.Rows(vIndice).Item("MARCA")), 0, Datos.Rows(vIndice).Item("MARCA"))
+            lcl_Marca = IIf(IsDBNull(Datos.Rows(vIndice).Item("MARCA")), "", Datos.Rows(vIndice).Item("MARCA"))
         If Datos.Columns.Contains("VALORSOBRESTOCK") Then _
             lcl_ValorSobreStock = IIf(IsDBNull(Datos.Rows(vIndice).Item("VALORSOBRESTOCK")), 0, Datos.Rows(vIndice).Item("VALORSOBRESTOCK"))
     End Sub
@@ -477,7 +477,6 @@ Public Class clsTablaQUERYMESESSTOCK
 
         ' Open throws if oCon is already open. Errors inside the Try blocks are shown in a message
         ' box and the call returns 0.
-        oCon.Open()
         Dim VDataAdapter As New SqlDataAdapter("", oCon)
 
         ' The shared parameters go only on the select command. Insert, update and delete run
@@ -485,6 +484,7 @@ Public Class clsTablaQUERYMESESSTOCK
         For Each vParm As SqlParameter In lcl_Parametros
             VDataAdapter.SelectCommand.Parameters.Add(vParm)
         Next
+        oCon.Open()
 
         ' The command kind is taken from the first six characters in lower case, so leading spaces
         ' or a WITH or EXEC statement fall through to Case Else.
@@ -533,6 +533,7 @@ Public Class clsTablaQUERYMESESSTOCK
                 End Try
 
         End Select
+        VDataAdapter.SelectCommand.Parameters.Clear()
         VDataAdapter.Dispose()
         oCon.Close()
         Return RecordAffected
