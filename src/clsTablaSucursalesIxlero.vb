@@ -23,6 +23,7 @@ Public Class clsTablaSucursalesIxlero
     Dim lcl_Parametros As Collection = New Collection
     Dim lcl_CampoClave As String = "CODIGO"
     Dim lcl_CODIGO As String
+    Dim lcl_CODIGOClave As String = ""
     Dim lcl_SUCURSAL As String
     Dim lcl_IXLERO As String
     Dim lcl_BODEGA As String
@@ -110,6 +111,7 @@ Public Class clsTablaSucursalesIxlero
 
         If Datos.Columns.Contains("CODIGO") Then
             lcl_CODIGO = IIf(IsDBNull(Datos.Rows(vIndice).Item("CODIGO")), "", Datos.Rows(vIndice).Item("CODIGO"))
+            lcl_CODIGOClave = lcl_CODIGO
         End If
 
         If Datos.Columns.Contains("SUCURSAL") Then
@@ -191,6 +193,7 @@ Public Class clsTablaSucursalesIxlero
 
     Private Sub LimpiaDatos()
         lcl_CODIGO = ""
+        lcl_CODIGOClave = ""
         lcl_SUCURSAL = ""
         lcl_IXLERO = ""
         lcl_BODEGA = ""
@@ -419,11 +422,11 @@ Public Class clsTablaSucursalesIxlero
         oCon.Close()
 
         ' An empty Datos is reloaded from the database so it has the table's columns; otherwise
-        ' the new row is appended locally without a reload.
+        ' a row the database accepted is appended locally without a reload.
         If Datos.Rows.Count = 0 Then
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf Resultado > 0 Then
             Dim dr As DataRow
             dr = Datos.NewRow
 
@@ -449,6 +452,7 @@ Public Class clsTablaSucursalesIxlero
     Public Function Guardar() As Integer
         Dim oDr As DataRow()
         Dim Resultado As Integer
+        Dim sClave As String = If(lcl_CODIGOClave <> "", lcl_CODIGOClave, If(lcl_CODIGO, ""))
         oCon.Open()
 
         Dim odt As OleDbDataAdapter = New System.Data.OleDb.OleDbDataAdapter("", oCon)
@@ -466,9 +470,9 @@ Public Class clsTablaSucursalesIxlero
             .UpdateCommand.Parameters.AddWithValue("@IXLERO", If(lcl_IXLERO, ""))
             .UpdateCommand.Parameters.AddWithValue("@BODEGA", If(lcl_BODEGA, ""))
             ' OleDb binds "?" placeholders by position, not by name, so this fifth value feeds the
-            ' WHERE clause. The same CODIGO both sets and selects the row, so the update hits the
-            ' row whose code equals the current value.
-            .UpdateCommand.Parameters.AddWithValue("@CODIGOCLAVE", If(lcl_CODIGO, ""))
+            ' WHERE clause. The code loaded with the record selects the row, so the update hits
+            ' that row even when CODIGO has been changed.
+            .UpdateCommand.Parameters.AddWithValue("@CODIGOCLAVE", sClave)
         End With
 
         Try
@@ -483,9 +487,9 @@ Public Class clsTablaSucursalesIxlero
         odt.Dispose()
         oCon.Close()
 
-        ' Expects a row with the current CODIGO already loaded in Datos; only the first match is
+        ' Expects a row with the record's loaded CODIGO already in Datos; only the first match is
         ' refreshed.
-        oDr = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
+        oDr = Datos.Select("CODIGO = '" & Replace(sClave, "'", "''") & "'")
 
         oDr(0).BeginEdit()
         oDr(0).Item("CODIGO") = lcl_CODIGO
@@ -496,6 +500,7 @@ Public Class clsTablaSucursalesIxlero
         ' The database already holds these values, so the row is marked unchanged and Datos
         ' reports no pending edits for it.
         oDr(0).AcceptChanges()
+        lcl_CODIGOClave = lcl_CODIGO
 
         Return Resultado
 
@@ -524,7 +529,7 @@ Public Class clsTablaSucursalesIxlero
         End Try
 
         odr = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
-        Datos.Rows.Remove(odr(0))
+        If Resultado > 0 AndAlso odr.Length > 0 Then Datos.Rows.Remove(odr(0))
 
         odt.Dispose()
 
@@ -597,6 +602,7 @@ Public Class clsTablaSucursalesIxlero
                 End Try
         End Select
 
+        odt.SelectCommand.Parameters.Clear()
         odt.Dispose()
 
         oCon.Close()
