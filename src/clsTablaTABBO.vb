@@ -122,7 +122,7 @@ Public Class clsTablaTABBO
         ' previously loaded row.
         LimpiaDatos()
 
-        If Datos.Rows.Count = 0 Or vIndice > Datos.Rows.Count Then Exit Sub
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
         If Datos.Columns.Contains("EMPRESA") Then
             lcl_EMPRESA = IIf(IsDBNull(Datos.Rows(vIndice).Item("EMPRESA")), "", Datos.Rows(vIndice).Item("EMPRESA"))
         End If
@@ -543,15 +543,15 @@ Public Class clsTablaTABBO
             Return lcl_ProveedorDeDatos
         End Get
         Set(ByVal value As String)
-            ' Setting this, or DireccionDatos, rebuilds the connection string from Provider and
-            ' Data Source alone. Every other key, such as credentials or database name, is
+            ' Setting this, or DireccionDatos, rebuilds the connection string from Data Source
+            ' alone; the provider is kept only in ProveedorDeDatos, as SqlConnection takes no
+            ' Provider key. Every other key, such as credentials or database name, is
             ' dropped, and oCon gets the new string.
             lcl_ProveedorDeDatos = value
 
             Dim CadenaConexion As OleDbConnectionStringBuilder
             CadenaConexion = New System.Data.OleDb.OleDbConnectionStringBuilder
             CadenaConexion.DataSource = lcl_DireccionDatos
-            CadenaConexion.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = CadenaConexion.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
 
@@ -567,7 +567,6 @@ Public Class clsTablaTABBO
             Dim CadenaConexion As OleDbConnectionStringBuilder
             CadenaConexion = New System.Data.OleDb.OleDbConnectionStringBuilder
             CadenaConexion.DataSource = lcl_DireccionDatos
-            CadenaConexion.Provider = lcl_ProveedorDeDatos
 
             lcl_ConnectionString = CadenaConexion.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
@@ -709,7 +708,7 @@ Public Class clsTablaTABBO
         If Datos.Rows.Count = 0 Then
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf Agregar > 0 Then
             Dim nRow As DataRow
             nRow = Datos.NewRow
             nRow.BeginEdit()
@@ -773,6 +772,7 @@ Public Class clsTablaTABBO
         Dim Dr() As DataRow
         ' The cached row is located by the same KOSU value the UPDATE used.
         Dr = Datos.Select("KOSU = '" & lcl_KOSU & "'")
+        If Dr.Length = 0 Then Return Guardar
         Dr(0).BeginEdit()
         Dr(0).Item("EMPRESA") = lcl_EMPRESA
         Dr(0).Item("KOSU") = lcl_KOSU
@@ -823,7 +823,7 @@ Public Class clsTablaTABBO
 
         Dim Dr() As DataRow
         Dr = Datos.Select("KOSU = '" & lcl_KOSU & "'")
-        Datos.Rows.Remove(Dr(0))
+        If Dr.Length > 0 Then Datos.Rows.Remove(Dr(0))
 
         oCmd.Dispose()
         oCon.Close()
@@ -889,6 +889,7 @@ Public Class clsTablaTABBO
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oCmd.SelectCommand.Parameters.Clear()
         oCmd.Dispose()
         oCon.Close()
     End Function
