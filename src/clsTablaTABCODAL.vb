@@ -481,7 +481,8 @@ Public Class clsTablaTABCODAL
             ocsb.DataSource = lcl_DireccionDatos
             ocsb.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = ocsb.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            ocsb.Remove("Provider")
+            oCon.ConnectionString = ocsb.ConnectionString
         End Set
     End Property
     Public Property DireccionDatos() As String
@@ -496,7 +497,8 @@ Public Class clsTablaTABCODAL
             ocsb.DataSource = lcl_DireccionDatos
             ocsb.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = ocsb.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            ocsb.Remove("Provider")
+            oCon.ConnectionString = ocsb.ConnectionString
         End Set
     End Property
     Public Property ParametrosConexion() As String
@@ -681,12 +683,15 @@ Public Class clsTablaTABCODAL
         CargaParametros(oData.InsertCommand, CInt(lcl_CONMULTI))
 
         Try
-            ' Returns the rows affected, or 0 after the error is shown; the in-memory steps below
-            ' run in both cases.
+            ' Returns the rows affected, or 0 after the error is shown; after an error the
+            ' in-memory steps below are skipped.
             Agregar = oData.InsertCommand.ExecuteNonQuery
         Catch ex As Exception
             MsgBox(ex.Message)
             Agregar = 0
+            oData.Dispose()
+            oCon.Close()
+            Exit Function
         End Try
 
         ' The connection must be closed here because EjecutaQry below opens it again, and opening
@@ -777,6 +782,9 @@ Public Class clsTablaTABCODAL
         Catch ex As Exception
             MsgBox(ex.Message)
             Guardar = 0
+            oData.Dispose()
+            oCon.Close()
+            Exit Function
         End Try
 
         oData.Dispose()
@@ -786,6 +794,7 @@ Public Class clsTablaTABCODAL
             ' Only the first in-memory row with this KOPRAL is updated, whatever its KOEN.
             ' AcceptChanges marks it unchanged because the database already holds these values.
             RowsEncontradas = Datos.Select("KOPRAL = '" & lcl_KOPRAL & "'")
+            If RowsEncontradas.Length = 0 Then Exit Function
             RowsEncontradas(0).BeginEdit()
             RowsEncontradas(0)("KOPRAL") = lcl_KOPRAL
             RowsEncontradas(0)("KOPR") = lcl_KOPR
@@ -850,12 +859,15 @@ Public Class clsTablaTABCODAL
         Catch ex As Exception
             MsgBox(ex.Message)
             Eliminar = 0
+            oData.Dispose()
+            oCon.Close()
+            Exit Function
         End Try
 
         RowsEncontradas = Datos.Select("KOPRAL = '" & lcl_KOPRAL & "'")
         ' Remove drops the row outright instead of marking it deleted, so nothing is left pending
         ' in Datos. Only the first match is removed.
-        Datos.Rows.Remove(RowsEncontradas(0))
+        If RowsEncontradas.Length > 0 Then Datos.Rows.Remove(RowsEncontradas(0))
 
         oData.Dispose()
         oCon.Close()
