@@ -47,7 +47,6 @@ Public Class clsTablaTABFM
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Me.Datos.Clear()
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -79,7 +78,7 @@ Public Class clsTablaTABFM
     Public Sub CargaDatos(ByVal vIndice As Integer)
         LimpiaDatos()
         ' With no rows the fields stay blank.
-        If Me.Datos.Rows.Count = 0 Or vIndice > Me.Datos.Rows.Count Then Exit Sub
+        If Me.Datos.Rows.Count = 0 Or vIndice >= Me.Datos.Rows.Count Or vIndice < 0 Then Exit Sub
         ' DBNull is turned into an empty string, so KOFM and NOKOFM are never DBNull.
         lcl_KOFM = IIf(IsDBNull(Me.Datos.Rows(vIndice).Item("KOFM")), "", Me.Datos.Rows(vIndice).Item("KOFM"))
         lcl_NOKOFM = IIf(IsDBNull(Me.Datos.Rows(vIndice).Item("NOKOFM")), "", Me.Datos.Rows(vIndice).Item("NOKOFM"))
@@ -254,7 +253,7 @@ Public Class clsTablaTABFM
     Public Function Buscar(ByVal dValorClave As Double, ByVal sCampo As String) As Integer
         Dim oResultado As DataRow()
         Dim iCantidadFilas As Integer = 0
-        oResultado = Me.Datos.Select("[" & sCampo & "] = " & dValorClave)
+        oResultado = Me.Datos.Select("[" & sCampo & "] = " & CorrigeDecimal(dValorClave))
         iCantidadFilas = oResultado.Count
         If iCantidadFilas > 0 Then CargaDatos(Datos.Rows.IndexOf(oResultado(0)))
         Return iCantidadFilas
@@ -293,6 +292,7 @@ Public Class clsTablaTABFM
         End Try
         odtaTablas.Dispose()
         oCon.Close()
+        If iResultadoConsulta = 0 Then Return iResultadoConsulta
 
         ' An empty cache is reloaded from the database instead of getting a new row. A DataTable
         ' that was never filled has no KOFM or NOKOFM columns to write into.
@@ -341,6 +341,7 @@ Public Class clsTablaTABFM
         ' The cached row is the one with the same KOFM the UPDATE matched on. AcceptChanges marks
         ' it unchanged, so the cache holds no pending edits.
         vDatosFila = Me.Datos.Select("KOFM = '" & lcl_KOFM & "'")
+        If vDatosFila.Length = 0 Then Return iResultadoConsulta
         vDatosFila(0).BeginEdit()
         vDatosFila(0).Item("KOFM") = lcl_KOFM
         vDatosFila(0).Item("NOKOFM") = lcl_NOKOFM
@@ -368,7 +369,7 @@ Public Class clsTablaTABFM
 
         ' The cached row is removed by the same key, whatever number the DELETE returned.
         vDatosFila = Me.Datos.Select("KOFM = '" & lcl_KOFM & "'")
-        Me.Datos.Rows.Remove(vDatosFila(0))
+        If vDatosFila.Length > 0 Then Me.Datos.Rows.Remove(vDatosFila(0))
         odtaTablas.Dispose()
         oCon.Close()
         Return iResultadoConsulta
