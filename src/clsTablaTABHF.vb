@@ -14,6 +14,7 @@ Public Class clsTablaTABHF
     Private lcl_KOPF As String
     Private lcl_KOHF As String
     Private lcl_NOKOHF As String
+    Private lcl_KOHFOriginal As String
     Public Datos As New DataTable
     Public oCon As New SqlClient.SqlConnection
     Private lcl_Nuevo As Boolean = False
@@ -31,11 +32,9 @@ Public Class clsTablaTABHF
     End Sub
     Public Sub Cancelar()
         lcl_Nuevo = False
-        ' The current row's values are reloaded before Datos is emptied, so the fields keep them.
-        ' The table has no rows until RecargaDatosTabla runs again.
+        ' The current row's values are reloaded, so the fields keep them.
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -74,6 +73,7 @@ Public Class clsTablaTABHF
         lcl_KOPF = IIf(IsDBNull(Datos.Rows.Item(vIndice).Item("KOPF")), "", Datos.Rows.Item(vIndice).Item("KOPF"))
         lcl_KOHF = IIf(IsDBNull(Datos.Rows.Item(vIndice).Item("KOHF")), "", Datos.Rows.Item(vIndice).Item("KOHF"))
         lcl_NOKOHF = IIf(IsDBNull(Datos.Rows.Item(vIndice).Item("NOKOHF")), "", Datos.Rows.Item(vIndice).Item("NOKOHF"))
+        lcl_KOHFOriginal = lcl_KOHF
     End Sub
     Public Sub MoveNext()
         ' At the last row, or with an empty table where the index is -1, this only raises EOF and
@@ -128,6 +128,7 @@ Public Class clsTablaTABHF
         lcl_KOPF = ""
         lcl_KOHF = ""
         lcl_NOKOHF = ""
+        lcl_KOHFOriginal = ""
     End Sub
     Public Property KOFM() As String
         Get
@@ -191,11 +192,10 @@ Public Class clsTablaTABHF
         End Get
         Set(ByVal value As String)
             lcl_ProveedorDeDatos = value
-            ' The connection string is rebuilt from Data Source and Provider only. Any other
-            ' keywords in the previous string are dropped.
-            Dim oCB As New Data.OleDb.OleDbConnectionStringBuilder
+            ' The connection string is rebuilt from Data Source only, as a SQL connection string
+            ' takes no Provider keyword. Any other keywords in the previous string are dropped.
+            Dim oCB As New SqlClient.SqlConnectionStringBuilder
             oCB.DataSource = lcl_DireccionDatos
-            oCB.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oCB.ConnectionString
             Me.oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -206,10 +206,9 @@ Public Class clsTablaTABHF
         End Get
         Set(ByVal value As String)
             lcl_DireccionDatos = value
-            ' Same rebuild as ProveedorDeDatos: only Data Source and Provider survive.
-            Dim oCB As New Data.OleDb.OleDbConnectionStringBuilder
+            ' Same rebuild as ProveedorDeDatos: only Data Source survives.
+            Dim oCB As New SqlClient.SqlConnectionStringBuilder
             oCB.DataSource = lcl_DireccionDatos
-            oCB.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oCB.ConnectionString
             Me.oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -297,15 +296,15 @@ Public Class clsTablaTABHF
         oDA.Dispose()
         oCon.Close()
         ' With an empty table there is nothing to compare against, so the table is re-read and the
-        ' first row loaded. Otherwise the inserted values are appended as a local row without
-        ' re-reading.
+        ' first row loaded. Otherwise, when the insert succeeded, the inserted values are appended
+        ' as a local row without re-reading.
         If Datos.Rows.Count = 0 Then
             'si estaba vacio este datatable entonces recargamos todos los datos 
             'Para tener todos los ID, en caso que haya sido un Nuevo registro,
             'Ya que al ser un nuevo registro el ID no existe en el datatable
             RecargaDatosTabla()
             MoveFirst()
-        Else
+        ElseIf rowsAffected > 0 Then
             Dim oRow As DataRow = Datos.NewRow
             oRow.BeginEdit()
             oRow.Item("KOFM") = lcl_KOFM
@@ -314,6 +313,7 @@ Public Class clsTablaTABHF
             oRow.Item("NOKOHF") = lcl_NOKOHF
             oRow.EndEdit()
             Datos.Rows.Add(oRow)
+            lcl_KOHFOriginal = lcl_KOHF
             lcl_Nuevo = False
         End If
         Return rowsAffected
@@ -326,11 +326,12 @@ Public Class clsTablaTABHF
                               "TABHF.KOPF = @KOPF, " & _
                               "TABHF.KOHF = @KOHF, " & _
                               "TABHF.NOKOHF = @NOKOHF " & _
-                              "WHERE TABHF.KOHF = @KOHF", oCon)
+                              "WHERE TABHF.KOHF = @KOHFOriginal", oCon)
         oDA.UpdateCommand.Parameters.AddWithValue("@KOFM", If(lcl_KOFM, ""))
         oDA.UpdateCommand.Parameters.AddWithValue("@KOPF", If(lcl_KOPF, ""))
         oDA.UpdateCommand.Parameters.AddWithValue("@KOHF", If(lcl_KOHF, ""))
         oDA.UpdateCommand.Parameters.AddWithValue("@NOKOHF", If(lcl_NOKOHF, ""))
+        oDA.UpdateCommand.Parameters.AddWithValue("@KOHFOriginal", If(lcl_KOHFOriginal, ""))
         Dim rowsAffected As Integer
         Try
             rowsAffected = oDA.UpdateCommand.ExecuteNonQuery()
@@ -340,9 +341,9 @@ Public Class clsTablaTABHF
         End Try
         oDA.Dispose()
         oCon.Close()
-        ' This lookup requires a row with the current KOHF already in Datos; with no match,
-        ' actualRow(0) throws after the database update has already run.
-        Dim actualRow() As DataRow = Datos.Select("KOHF = '" & Replace(lcl_KOHF, "'", "''") _
+        ' This lookup requires a row with the KOHF last loaded or saved already in Datos; with no
+        ' match, actualRow(0) throws after the database update has already run.
+        Dim actualRow() As DataRow = Datos.Select("KOHF = '" & Replace(If(lcl_KOHFOriginal, ""), "'", "''") _
                                   & "'")
         actualRow(0).BeginEdit()
         actualRow(0).Item("KOFM") = lcl_KOFM
@@ -353,6 +354,7 @@ Public Class clsTablaTABHF
         ' AcceptChanges leaves the row Unchanged, so Datos matches the table without a later
         ' adapter Update.
         actualRow(0).AcceptChanges()
+        lcl_KOHFOriginal = lcl_KOHF
         Return rowsAffected
     End Function
     Public Function Eliminar() As Integer
@@ -369,11 +371,11 @@ Public Class clsTablaTABHF
             rowsAffected = 0
         End Try
         ' Like Guardar, this requires a row with the current KOHF in Datos. The local row is
-        ' removed whatever the delete returned.
-        Dim actualRow() As DataRow = Datos.Select("KOHF = '" & Replace(lcl_KOHF, "'", "''") & "'")
-        Datos.Rows.Remove(actualRow(0))
+        ' removed only when the delete affected a row.
         oDA.Dispose()
         oCon.Close()
+        Dim actualRow() As DataRow = Datos.Select("KOHF = '" & Replace(lcl_KOHF, "'", "''") & "'")
+        If rowsAffected > 0 Then Datos.Rows.Remove(actualRow(0))
         Return rowsAffected
     End Function
     Public Function EjecutaQry(ByVal StringQry As String) As Integer
