@@ -40,8 +40,7 @@ Public Class clsTablaTABPF
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        ' Datos ends empty, and the fields keep the row loaded just before.
-        Datos.Clear()
+        ' Datos keeps its rows, and the fields are reloaded from the current row.
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -216,11 +215,10 @@ Public Class clsTablaTABPF
         End Get
         Set(ByVal Value As String)
             lcl_DireccionDatos = Value
-            ' The string is rebuilt from only the data source and provider, so any other keywords
+            ' The string is rebuilt from only the data source, so any other keywords
             ' in the previous connection string are dropped.
-            Dim builder As New System.Data.OleDb.OleDbConnectionStringBuilder
+            Dim builder As New SqlConnectionStringBuilder
             builder.DataSource = lcl_DireccionDatos
-            builder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = builder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -345,6 +343,9 @@ Public Class clsTablaTABPF
         End Try
         oCmd.Dispose()
         oCon.Close()
+        If i = 0 Then
+            Return i
+        End If
         ' With nothing loaded, Datos may have no columns yet, so the table is read back instead of
         ' adding a NewRow whose "KOFM" column would not exist.
         If Datos.Rows.Count = 0 Then
@@ -419,16 +420,16 @@ Public Class clsTablaTABPF
             MsgBox(ex.Message)
             i = 0
         End Try
+        oCmd.Dispose()
+        oCon.Close()
         'Actualizamos la Tabla (Datos) asociada
         Dim Filas() As DataRow
         ' Same precondition as in Guardar: the deleted code must be present in Datos, or Filas(0)
-        ' throws while the connection is still open.
+        ' throws after the connection has been closed.
         Filas = Datos.Select("KOPF = '" & Replace(lcl_KOPF, "'", "''") & "'")
         Datos.Rows.Remove(Filas(0))
 
 
-        oCmd.Dispose()
-        oCon.Close()
         Return i
     End Function
 
