@@ -78,7 +78,6 @@ Public Class clsTablaTABPP
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
 
     End Sub
 
@@ -396,7 +395,8 @@ Public Class clsTablaTABPP
             Conn.DataSource = lcl_DireccionDatos
             Conn.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = Conn.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            Conn.Remove("Provider")
+            oCon.ConnectionString = Conn.ConnectionString
         End Set
     End Property
 
@@ -411,7 +411,8 @@ Public Class clsTablaTABPP
             Conn.DataSource = lcl_DireccionDatos
             Conn.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = Conn.ConnectionString
-            oCon.ConnectionString = lcl_ConnectionString
+            Conn.Remove("Provider")
+            oCon.ConnectionString = Conn.ConnectionString
         End Set
     End Property
 
@@ -436,7 +437,7 @@ Public Class clsTablaTABPP
     ''' </summary>
     Public Overloads Function Buscar(ByVal sValorClave As String) As Integer
         Dim drResultados() As DataRow
-        drResultados = Datos.Select("KOLT = '" & sValorClave & "'")
+        drResultados = Datos.Select("KOLT = '" & Replace(sValorClave, "'", "''") & "'")
 
         Buscar = drResultados.Count()
         If Buscar > 0 Then
@@ -519,7 +520,7 @@ Public Class clsTablaTABPP
             'Creamos y seteamos el comando de adicion
             .InsertCommand = New SqlCommand("INSERT INTO TABPP " & _
             "(TILT,KOLT,MELT,MOLT,TIMOLT,NOKOLT,FEVI,OPERA,ECUDEF01UD,ECUDEF02UD,KOSUNOKOLT,SSIDESPDIR)" & _
-            "VALUES(@TILT,@KOLT,@MELT,@MOLT,@TIMOLT,@NOKOLT,{d '" & Format(lcl_FEVI, "yyyy-MM-dd") & "'},@OPERA,@ECUDEF01UD,@ECUDEF02UD,@KOSUNOKOLT," & lcl_SSIDESPDIR.ToString & ")", oCon)
+            "VALUES(@TILT,@KOLT,@MELT,@MOLT,@TIMOLT,@NOKOLT,{d '" & Format(lcl_FEVI, "yyyy-MM-dd") & "'},@OPERA,@ECUDEF01UD,@ECUDEF02UD,@KOSUNOKOLT,@SSIDESPDIR)", oCon)
             .InsertCommand.Parameters.AddWithValue("@TILT", If(lcl_TILT, ""))
             .InsertCommand.Parameters.AddWithValue("@KOLT", If(lcl_KOLT, ""))
             .InsertCommand.Parameters.AddWithValue("@MELT", If(lcl_MELT, ""))
@@ -530,6 +531,7 @@ Public Class clsTablaTABPP
             .InsertCommand.Parameters.AddWithValue("@ECUDEF01UD", If(lcl_ECUDEF01UD, ""))
             .InsertCommand.Parameters.AddWithValue("@ECUDEF02UD", If(lcl_ECUDEF02UD, ""))
             .InsertCommand.Parameters.AddWithValue("@KOSUNOKOLT", If(lcl_KOSUNOKOLT, ""))
+            .InsertCommand.Parameters.AddWithValue("@SSIDESPDIR", lcl_SSIDESPDIR)
             Try
                 'Ejecutamos el comando
                 Agregar = .InsertCommand.ExecuteNonQuery()
@@ -543,6 +545,7 @@ Public Class clsTablaTABPP
         daDataAdapter.Dispose()
         'Cerramos la conexion
         oCon.Close()
+        If Agregar = 0 Then Exit Function
 
         ' NewRow on an empty, never-filled Datos would have no columns to assign, so the first
         ' insert reloads the whole table instead. Later inserts append locally and leave
@@ -584,7 +587,7 @@ Public Class clsTablaTABPP
         With daDataAdapter
             'Creamos y seteamos el comando de modificar
             .UpdateCommand = New SqlCommand("UPDATE TABPP " & _
-                                        "SET TABPP.TILT = @TILT, TABPP.KOLT = @KOLT, TABPP.MELT = @MELT, TABPP.MOLT = @MOLT, TABPP.TIMOLT = @TIMOLT, TABPP.NOKOLT = @NOKOLT, TABPP.FEVI = #" & lcl_FEVI.ToString("HH:mm") & "#, TABPP.OPERA = @OPERA, TABPP.ECUDEF01UD = @ECUDEF01UD, TABPP.ECUDEF02UD = @ECUDEF02UD, TABPP.KOSUNOKOLT = @KOSUNOKOLT, TABPP.SSIDESPDIR = " & lcl_SSIDESPDIR.ToString & " WHERE TABPP.KOLT = @KOLT", oCon)
+                                        "SET TABPP.TILT = @TILT, TABPP.KOLT = @KOLT, TABPP.MELT = @MELT, TABPP.MOLT = @MOLT, TABPP.TIMOLT = @TIMOLT, TABPP.NOKOLT = @NOKOLT, TABPP.FEVI = @FEVI, TABPP.OPERA = @OPERA, TABPP.ECUDEF01UD = @ECUDEF01UD, TABPP.ECUDEF02UD = @ECUDEF02UD, TABPP.KOSUNOKOLT = @KOSUNOKOLT, TABPP.SSIDESPDIR = @SSIDESPDIR WHERE TABPP.KOLT = @KOLT", oCon)
             .UpdateCommand.Parameters.AddWithValue("@TILT", If(lcl_TILT, ""))
             .UpdateCommand.Parameters.AddWithValue("@KOLT", If(lcl_KOLT, ""))
             .UpdateCommand.Parameters.AddWithValue("@MELT", If(lcl_MELT, ""))
@@ -595,6 +598,8 @@ Public Class clsTablaTABPP
             .UpdateCommand.Parameters.AddWithValue("@ECUDEF01UD", If(lcl_ECUDEF01UD, ""))
             .UpdateCommand.Parameters.AddWithValue("@ECUDEF02UD", If(lcl_ECUDEF02UD, ""))
             .UpdateCommand.Parameters.AddWithValue("@KOSUNOKOLT", If(lcl_KOSUNOKOLT, ""))
+            .UpdateCommand.Parameters.AddWithValue("@FEVI", lcl_FEVI)
+            .UpdateCommand.Parameters.AddWithValue("@SSIDESPDIR", lcl_SSIDESPDIR)
             Try
                 'Ejecutamos el comando
                 Guardar = .UpdateCommand.ExecuteNonQuery()
@@ -606,9 +611,11 @@ Public Class clsTablaTABPP
         daDataAdapter.Dispose()
         'Cerramos la conexion
         oCon.Close()
+        If Guardar = 0 Then Exit Function
         Dim drResultados() As DataRow
 
-        drResultados = Datos.Select("KOLT = '" & lcl_KOLT & "'")
+        drResultados = Datos.Select("KOLT = '" & Replace(lcl_KOLT, "'", "''") & "'")
+        If drResultados.Length = 0 Then Exit Function
         drResultados(0).BeginEdit()
         drResultados(0)("TILT") = lcl_TILT
         drResultados(0)("KOLT") = lcl_KOLT
@@ -649,7 +656,7 @@ Public Class clsTablaTABPP
         'Eliminamos el Registro del DataTable
         Dim drResultados() As DataRow
         drResultados = Datos.Select("KOLT = '" & lcl_KOLT & "'")
-        Datos.Rows.Remove(drResultados(0))
+        If Eliminar > 0 Then Datos.Rows.Remove(drResultados(0))
 
         daDataAdapter.Dispose()
         ' Cerramos la conexion
@@ -727,6 +734,7 @@ Public Class clsTablaTABPP
                         MsgBox(exp.Message)
                     End Try
             End Select
+            daDataAdapter.SelectCommand.Parameters.Clear()
             daDataAdapter.Dispose()
             oCon.Close()
         End If
