@@ -159,10 +159,11 @@ Public Class clsTablaTABPRE
         If Datos.Rows.Count = 0 Or vIndice >= Datos.Rows.Count Or vIndice < 0 Then
             Exit Sub
         End If
-        ' Only KOPR and PP01UD are copied from the row. All other fields stay at the empty values
-        ' set by LimpiaDatos, including PP02UD.
+        ' Only KOPR, PP01UD and PP02UD are copied from the row. All other fields stay at the empty
+        ' values set by LimpiaDatos.
         lcl_KOPR = IIf(IsDBNull(Datos.Rows(vIndice).Item("KOPR")) = True, "", Datos.Rows(vIndice).Item("KOPR"))
         lcl_PP01UD = IIf(IsDBNull(Datos.Rows(vIndice).Item("PP01UD")) = True, 0, Datos.Rows(vIndice).Item("PP01UD"))
+        lcl_PP02UD = IIf(IsDBNull(Datos.Rows(vIndice).Item("PP02UD")) = True, 0, Datos.Rows(vIndice).Item("PP02UD"))
     End Sub
     ''' <summary>
     ''' At the last row, or on an empty table, only EOF is set and the index does not move.
@@ -680,6 +681,11 @@ Public Class clsTablaTABPRE
         End If
         NuevoIndice = lId
     End Function
+    Private Sub AsignaCampo(ByVal oRow As DataRow, ByVal sCampo As String, ByVal vValor As Object)
+        If oRow.Table.Columns.Contains(sCampo) Then
+            oRow.Item(sCampo) = vValor
+        End If
+    End Sub
     ''' <summary>
     ''' Inserts every column from the current fields and returns the rows affected, or 0 after
     ''' showing the error.
@@ -705,8 +711,8 @@ Public Class clsTablaTABPRE
             .InsertCommand.Parameters.AddWithValue("@KOPR", If(lcl_KOPR, ""))
             .InsertCommand.Parameters.AddWithValue("@KOPRRA", If(lcl_KOPRRA, ""))
             .InsertCommand.Parameters.AddWithValue("@KOPRTE", If(lcl_KOPRTE, ""))
-            ' FEVI is sent as hour and minute text only, for example 14:05.
-            .InsertCommand.Parameters.AddWithValue("@FEVI", lcl_FEVI.ToString("HH:mm"))
+            ' FEVI is sent as a date. An unset date is sent as hour and minute text, 00:00.
+            .InsertCommand.Parameters.AddWithValue("@FEVI", If(lcl_FEVI = Nothing, CObj(lcl_FEVI.ToString("HH:mm")), CObj(lcl_FEVI)))
             .InsertCommand.Parameters.AddWithValue("@ECUACION", If(lcl_ECUACION, ""))
             .InsertCommand.Parameters.AddWithValue("@RLUD", lcl_RLUD)
             .InsertCommand.Parameters.AddWithValue("@PP01UD", lcl_PP01UD)
@@ -747,6 +753,7 @@ Public Class clsTablaTABPRE
         End With
         oCmd.Dispose()
         oCon.Close()
+        If Agregar = 0 Then Exit Function
         ' When the table is empty it is reloaded from the database and positioned on the first
         ' row. Otherwise the new row is appended locally without another query.
         If Datos.Rows.Count = 0 Then
@@ -757,42 +764,42 @@ Public Class clsTablaTABPRE
             oRow = Datos.NewRow
             With oRow
                 .BeginEdit()
-                .Item("KOLT") = lcl_KOLT
-                .Item("KOPR") = lcl_KOPR
-                .Item("KOPRRA") = lcl_KOPRRA
-                .Item("KOPRTE") = lcl_KOPRTE
-                .Item("FEVI") = lcl_FEVI
-                .Item("ECUACION") = lcl_ECUACION
-                .Item("RLUD") = lcl_RLUD
-                .Item("PP01UD") = lcl_PP01UD
-                .Item("MG01UD") = lcl_MG01UD
-                .Item("DTMA01UD") = lcl_DTMA01UD
-                .Item("PP02UD") = lcl_PP02UD
-                .Item("MG02UD") = lcl_MG02UD
-                .Item("DTMA02UD") = lcl_DTMA02UD
-                .Item("PPUL01") = lcl_PPUL01
-                .Item("PPUL02") = lcl_PPUL02
-                .Item("PM01") = lcl_PM01
-                .Item("PM02") = lcl_PM02
-                .Item("C_INSUMOS") = lcl_C_INSUMOS
-                .Item("C_MAQUINAS") = lcl_C_MAQUINAS
-                .Item("C_M_OBRA") = lcl_C_M_OBRA
-                .Item("C_FABRIC") = lcl_C_FABRIC
-                .Item("C_COMPRA") = lcl_C_COMPRA
-                .Item("C_LIBRE") = lcl_C_LIBRE
-                .Item("ECUACIONU2") = lcl_ECUACIONU2
-                .Item("EMG01UD") = lcl_EMG01UD
-                .Item("EMG02UD") = lcl_EMG02UD
-                .Item("EDTMA01UD") = lcl_EDTMA01UD
-                .Item("EDTMA02UD") = lcl_EDTMA02UD
-                .Item("DSCTONRO1") = lcl_DSCTONRO1
-                .Item("FORM_029") = lcl_FORM_029
-                .Item("DSCTONRO2") = lcl_DSCTONRO2
-                .Item("FORM_031") = lcl_FORM_031
-                .Item("DSCTONRO3") = lcl_DSCTONRO3
-                .Item("FORM_033") = lcl_FORM_033
-                .Item("FLETE1") = lcl_FLETE1
-                .Item("FORM_035") = lcl_FORM_035
+                AsignaCampo(oRow, "KOLT", lcl_KOLT)
+                AsignaCampo(oRow, "KOPR", lcl_KOPR)
+                AsignaCampo(oRow, "KOPRRA", lcl_KOPRRA)
+                AsignaCampo(oRow, "KOPRTE", lcl_KOPRTE)
+                AsignaCampo(oRow, "FEVI", lcl_FEVI)
+                AsignaCampo(oRow, "ECUACION", lcl_ECUACION)
+                AsignaCampo(oRow, "RLUD", lcl_RLUD)
+                AsignaCampo(oRow, "PP01UD", lcl_PP01UD)
+                AsignaCampo(oRow, "MG01UD", lcl_MG01UD)
+                AsignaCampo(oRow, "DTMA01UD", lcl_DTMA01UD)
+                AsignaCampo(oRow, "PP02UD", lcl_PP02UD)
+                AsignaCampo(oRow, "MG02UD", lcl_MG02UD)
+                AsignaCampo(oRow, "DTMA02UD", lcl_DTMA02UD)
+                AsignaCampo(oRow, "PPUL01", lcl_PPUL01)
+                AsignaCampo(oRow, "PPUL02", lcl_PPUL02)
+                AsignaCampo(oRow, "PM01", lcl_PM01)
+                AsignaCampo(oRow, "PM02", lcl_PM02)
+                AsignaCampo(oRow, "C_INSUMOS", lcl_C_INSUMOS)
+                AsignaCampo(oRow, "C_MAQUINAS", lcl_C_MAQUINAS)
+                AsignaCampo(oRow, "C_M_OBRA", lcl_C_M_OBRA)
+                AsignaCampo(oRow, "C_FABRIC", lcl_C_FABRIC)
+                AsignaCampo(oRow, "C_COMPRA", lcl_C_COMPRA)
+                AsignaCampo(oRow, "C_LIBRE", lcl_C_LIBRE)
+                AsignaCampo(oRow, "ECUACIONU2", lcl_ECUACIONU2)
+                AsignaCampo(oRow, "EMG01UD", lcl_EMG01UD)
+                AsignaCampo(oRow, "EMG02UD", lcl_EMG02UD)
+                AsignaCampo(oRow, "EDTMA01UD", lcl_EDTMA01UD)
+                AsignaCampo(oRow, "EDTMA02UD", lcl_EDTMA02UD)
+                AsignaCampo(oRow, "DSCTONRO1", lcl_DSCTONRO1)
+                AsignaCampo(oRow, "FORM_029", lcl_FORM_029)
+                AsignaCampo(oRow, "DSCTONRO2", lcl_DSCTONRO2)
+                AsignaCampo(oRow, "FORM_031", lcl_FORM_031)
+                AsignaCampo(oRow, "DSCTONRO3", lcl_DSCTONRO3)
+                AsignaCampo(oRow, "FORM_033", lcl_FORM_033)
+                AsignaCampo(oRow, "FLETE1", lcl_FLETE1)
+                AsignaCampo(oRow, "FORM_035", lcl_FORM_035)
                 .EndEdit()
                 Datos.Rows.Add(oRow)
                 ' Nuevo is reset only on this branch.
@@ -827,13 +834,14 @@ Public Class clsTablaTABPRE
         End With
         oCmd.Dispose()
         oCon.Close()
+        If Guardar = 0 Then Exit Function
 
         ' KOPR alone is enough to find the local row because RecargaDatosTabla loads only the rows
         ' of the list in CodigoLista. The current KOPR must be present in Datos, or fRows(0)
         ' fails.
         Dim fRows As DataRow() = Datos.Select("KOPR = '" & lcl_KOPR & "'")
         fRows(0).BeginEdit()
-        fRows(0).Item("KOLT") = lcl_KOLT
+        fRows(0).Item("KOLT") = If(lcl_CodigoLista, "")
         fRows(0).Item("KOPR") = lcl_KOPR
         fRows(0).Item("PP01UD") = lcl_PP01UD
         fRows(0).Item("PP02UD") = lcl_PP02UD
@@ -858,11 +866,13 @@ Public Class clsTablaTABPRE
                 Eliminar = 0
             End Try
         End With
-        ' The local row is found by KOPR only, which holds because Datos carries a single list.
-        Dim fRows As DataRow() = Datos.Select("KOPR = '" & lcl_KOPR & "'")
-        Datos.Rows.Remove(fRows(0))
         oCmd.Dispose()
         oCon.Close()
+        ' The local row is found by KOPR only, which holds because Datos carries a single list.
+        Dim fRows As DataRow() = Datos.Select("KOPR = '" & lcl_KOPR & "'")
+        If Eliminar > 0 AndAlso fRows.Length > 0 Then
+            Datos.Rows.Remove(fRows(0))
+        End If
     End Function
     Public Function EjecutaQry(ByVal StringQry As String) As Integer
         Dim oCmd As SqlClient.SqlDataAdapter
