@@ -55,7 +55,6 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
         ' Reloads the fields from the row at the current index, undoing edits made since
         ' NuevoRegistro.
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     Public ReadOnly Property Count() As Integer
@@ -251,7 +250,7 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
 
     Function Buscar(sValorClave As String) As Integer
         Buscar = 0
-        Dim r = Datos.Select("KORU = '" & sValorClave & "'")
+        Dim r = Datos.Select("KORU = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = r.Count()
         If Buscar > 0 Then
             ' Loads the first match into the fields but leaves Indice where it was. With no match
@@ -321,6 +320,7 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
 
         da.Dispose()
         oCon.Close()
+        If Agregar = 0 Then Exit Function
 
         ' A table that was never filled has no columns, so NewRow would lack KORU and NOKORU. The
         ' first insert reloads the table from the server instead.
@@ -355,7 +355,8 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
         End Try
         da.Dispose()
         oCon.Close()
-        Dim rs() As DataRow = Datos.Select("KORU = '" & lcl_KORU & "'")
+        Dim rs() As DataRow = Datos.Select("KORU = '" & Replace(lcl_KORU, "'", "''") & "'")
+        If rs.Length = 0 Then Exit Function
         rs(0).BeginEdit()
         rs(0).Item("KORU") = lcl_KORU
         rs(0).Item("NOKORU") = lcl_NOKORU
@@ -373,8 +374,8 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
             MsgBox(ex.Message)
             Eliminar = 0
         End Try
-        Dim rs() As DataRow = Datos.Select("KORU = '" & lcl_KORU & "'")
-        Datos.Rows.Remove(rs(0))
+        Dim rs() As DataRow = Datos.Select("KORU = '" & Replace(lcl_KORU, "'", "''") & "'")
+        If Eliminar > 0 AndAlso rs.Length > 0 Then Datos.Rows.Remove(rs(0))
 
         da.Dispose()
         oCon.Close()
@@ -448,6 +449,7 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
 
         End Select
 
+        da.SelectCommand.Parameters.Clear()
         da.Dispose()
         oCon.Close()
 
