@@ -117,7 +117,7 @@ Public Class clsTablaTablaConversiones
         ' Clearing first means a column missing from Datos leaves its field blank instead of
         ' keeping the previous record's value.
         LimpiaDatos()
-        If Datos.Rows.Count = 0 Or vIndice > Datos.Rows.Count Then Exit Sub
+        If Datos.Rows.Count = 0 Or vIndice < 0 Or vIndice >= Datos.Rows.Count Then Exit Sub
         ' Only columns present in Datos are copied; DBNull becomes "" for text fields and 0 for
         ' IXLERO and RANDOM.
         If Datos.Columns.Contains("ID") Then lcl_ID = CStr(IIf(IsDBNull(Datos.Rows(vIndice).Item("ID")) = True, "", Datos.Rows(vIndice).Item("ID")))
@@ -335,7 +335,7 @@ Public Class clsTablaTablaConversiones
         Dim findTheseVals() As DataRow
         ' Moves to the first match and returns how many rows matched; with no match the index and
         ' fields are left unchanged.
-        findTheseVals = Datos.Select(lcl_CampoClave & " = '" & sValorClave & "'")
+        findTheseVals = Datos.Select(lcl_CampoClave & " = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = findTheseVals.Count
         If Buscar > 0 Then
             lcl_Indice = Datos.Rows.IndexOf(findTheseVals(0))
@@ -429,6 +429,7 @@ Public Class clsTablaTablaConversiones
             MoveFirst()
             Exit Function
         End If
+        If Agregar = 0 Then Exit Function
         ' Otherwise the new record is added to Datos from the fields without rereading the table;
         ' the index does not move.
         dRow = Datos.NewRow
@@ -478,6 +479,7 @@ Public Class clsTablaTablaConversiones
         Dim dBuscar() As DataRow
         ' The local row is looked up by the same ID, compared as quoted text.
         dBuscar = Datos.Select(lcl_CampoClave & " = '" & lcl_ID & "'")
+        If dBuscar.Length = 0 Then Exit Function
         With dBuscar(0)
             .BeginEdit()
             .Item("ID") = lcl_ID
@@ -498,6 +500,7 @@ Public Class clsTablaTablaConversiones
     Public Function Eliminar() As Integer
         oCon.Open()
         Dim dBuscar() As DataRow
+        Dim bFallo As Boolean = False
         Dim data_Adaptador As New OleDb.OleDbDataAdapter("", oCon)
         With data_Adaptador
             .DeleteCommand = New OleDb.OleDbCommand("DELETE FROM TablaConversiones WHERE ID = ?", oCon)
@@ -506,12 +509,13 @@ Public Class clsTablaTablaConversiones
                 Eliminar = .DeleteCommand.ExecuteNonQuery
             Catch ex As Exception
                 MsgBox(ex.Message)
+                bFallo = True
                 Eliminar = 0
             End Try
         End With
         ' The local copy is found by the same ID and removed from Datos.
         dBuscar = Datos.Select(lcl_CampoClave & " = '" & lcl_ID & "'")
-        Datos.Rows.Remove(dBuscar(0))
+        If Not bFallo AndAlso dBuscar.Length > 0 Then Datos.Rows.Remove(dBuscar(0))
         data_Adaptador.Dispose()
         oCon.Close()
     End Function
@@ -572,6 +576,7 @@ Public Class clsTablaTablaConversiones
                     MsgBox(ex.Message)
                 End Try
         End Select
+        data_Adaptador.SelectCommand.Parameters.Clear()
         data_Adaptador.Dispose()
         oCon.Close()
     End Function
