@@ -134,6 +134,7 @@ Public Class frmCompras
             OC = CargarDocumento(Item.Text)
         Catch ex As Exception
             MsgBox(ex.Message)
+            frmOC.Dispose()
             Exit Sub
         End Try
         ' CargarDocumento only finds purchase orders (OCC); a delivery-note or invoice number
@@ -202,6 +203,7 @@ Public Class frmCompras
         End With
 
         frmOC.ShowDialog(Me)
+        frmOC.Dispose()
     End Sub
 
     Private Sub ListView1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ListView1.SelectedIndexChanged
