@@ -31,6 +31,10 @@ Public Class frmConversiones
         If Interno Then Exit Sub
 
         oTablaConversiones.Buscar(DataGridView1.Rows(e.RowIndex).Cells(0).Value + DataGridView1.Rows(e.RowIndex).Cells(2).Value)
+        If (e.ColumnIndex = 5 Or e.ColumnIndex = 6) AndAlso Not IsNumeric(e.FormattedValue) Then
+            e.Cancel = True
+            Exit Sub
+        End If
         ' Marks the record as changed so that Aceptar writes it again.
         If (e.ColumnIndex = 5 Or e.ColumnIndex = 6) And e.FormattedValue <> DataGridView1.CurrentCell.Value Then
             If e.ColumnIndex = 5 Then
@@ -177,7 +181,7 @@ Public Class frmConversiones
             Dim rta As MsgBoxResult
             rta = MsgBox("¿Está seguro de querer eliminar este registro?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Eliminar Conversión")
 
-            If rta = vbNo Then
+            If rta = vbNo OrElse DataGridView1.CurrentRow.IsNewRow Then
                 e.SuppressKeyPress = True
                 Exit Sub
             End If
@@ -322,7 +326,7 @@ Public Class frmConversiones
                 txtDescRandom.Width = e.Column.Width
         End Select
         ' The group box is 20 pixels wider than the right edge of the last box.
-        GroupBox1.Width = PosX + txtDescRandom.Width + 20
+        GroupBox1.Width = txtDescRandom.Left + txtDescRandom.Width + 20
     End Sub
 
     Private Sub txtProveedor_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProveedor.Enter
