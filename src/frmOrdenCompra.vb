@@ -48,6 +48,7 @@ Public Class frmOrdenCompra
         ' this row.
         CodigoBusqueda = ""
         DescripcionBusqueda = ""
+        UnidadBusqueda = ""
 
         Dim _FrmAsociarCodigosAlt As New frmAsociarCodigosAlt
         Dim _Resultado As DialogResult = _FrmAsociarCodigosAlt.ShowDialog(Me)
@@ -230,6 +231,11 @@ Public Class frmOrdenCompra
         ' from the committed value.
         If DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).FormattedValue <> DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).EditedFormattedValue AndAlso e.ColumnIndex = 7 Then
 
+            If Not IsNumeric(DataGridView1.Rows(e.RowIndex).Cells(7).EditedFormattedValue) Then
+                e.Cancel = True
+                Exit Sub
+            End If
+
             ' The new multiple is the edited quantity divided by the order quantity in column 6.
             ' For example, 10 ordered and 25 typed stores MULTIPLO 2.5. When both are equal the
             ' multiple is 1 and CONMULTI is cleared; otherwise CONMULTI is set.
@@ -257,7 +263,7 @@ Public Class frmOrdenCompra
 
     Private Sub EliminarCodigoAlternativoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EliminarCodigoAlternativoToolStripMenuItem.Click
 
-        If MsgBox("¿Está seguro de querer eliminar el código alternativo " + DataGridView1.Rows(IndiceFila).Cells(0).Value + " para el producto " + DataGridView1.Rows(IndiceFila).Cells(3).Value + "?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Codigos Alternativos") = MsgBoxResult.Ok Then
+        If MsgBox("¿Está seguro de querer eliminar el código alternativo " + DataGridView1.Rows(IndiceFila).Cells(0).Value + " para el producto " + DataGridView1.Rows(IndiceFila).Cells(3).Value + "?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, "Codigos Alternativos") = MsgBoxResult.Ok Then
             With New clsTablaTABCODAL
                 .ConnectionString = sConexion
                 ' The row is matched on all three keys: alternate code, internal code and
@@ -332,7 +338,7 @@ Public Class frmOrdenCompra
                 Producto.UnidadRandom = Alternativo.CmbUnidad.Text
 
                 If Alternativo.CBUsarMultiplo.Checked Then
-                    Producto.CantidadRandom = Producto.Cantidad * IIf(IsNumeric(Alternativo.TxtMultiplo.Text), Alternativo.TxtMultiplo.Text, 0)
+                    Producto.CantidadRandom = Producto.Cantidad * IIf(IsNumeric(Alternativo.TxtMultiplo.Text), Alternativo.TxtMultiplo.Text, 1)
                 Else
                     Producto.CantidadRandom = Producto.Cantidad
                 End If
