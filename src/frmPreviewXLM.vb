@@ -76,7 +76,7 @@ Public Class frmPreviewXLM
                     lItemListView.SubItems.Add(node.ChildNodes(5).ChildNodes(0).Value)
                     ' The unit price is line total divided by quantity, for example 1500 / 12 =
                     ' 125.00, with two decimals and digit grouping.
-                    lItemListView.SubItems.Add(FormatNumber(CDbl(node.ChildNodes(7).ChildNodes(0).Value) / CDbl(node.ChildNodes(4).ChildNodes(0).Value), 2, TriState.True))
+                    lItemListView.SubItems.Add(FormatNumber(Double.Parse(node.ChildNodes(7).ChildNodes(0).Value, System.Globalization.CultureInfo.InvariantCulture) / Double.Parse(node.ChildNodes(4).ChildNodes(0).Value, System.Globalization.CultureInfo.InvariantCulture), 2, TriState.True))
 
                     Me.ListView1.Items.Add(lItemListView)
 
@@ -123,7 +123,7 @@ Public Class frmPreviewXLM
                 sSucursal = "FIRW100400250"
             End If
 
-            nCantidad = lItemListView.SubItems(3).Text
+            nCantidad = Double.Parse(lItemListView.SubItems(3).Text, System.Globalization.CultureInfo.InvariantCulture)
             ' This is read back from the formatted text, so the price written is already rounded
             ' to two decimals.
             nPrecio = lItemListView.SubItems(5).Text
@@ -136,6 +136,7 @@ Public Class frmPreviewXLM
         ' After writing, the list is empty, so the order must be loaded again to generate another
         ' file.
         Me.ListView1.Items.Clear()
+        Me.btnGenerar.Enabled = False
 
     End Sub
 
@@ -218,11 +219,14 @@ Public Class frmPreviewXLM
         ' The Jet 4.0 provider reads .xls workbooks and runs only in a 32-bit process.
         cnnConversiones.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strConexion & ";Extended Properties=Excel 8.0;"
         cnnConversiones.Open()
-        cmmConversiones.CommandText = "SELECT * FROM [Hoja1$]"
-        cmmConversiones.Connection = cnnConversiones
-        dtaConversiones.SelectCommand = cmmConversiones
-        dtaConversiones.Fill(dtsConversiones, "Conversiones")
-        cnnConversiones.Close()
+        Try
+            cmmConversiones.CommandText = "SELECT * FROM [Hoja1$]"
+            cmmConversiones.Connection = cnnConversiones
+            dtaConversiones.SelectCommand = cmmConversiones
+            dtaConversiones.Fill(dtsConversiones, "Conversiones")
+        Finally
+            cnnConversiones.Close()
+        End Try
 
         dtNuevo = dtsConversiones.Tables(0)
         ' This throws if the sheet has no data rows; otherwise it only warns, and the table is
