@@ -418,12 +418,11 @@ Public Class ClsConsultaSaldo
             Return lcl_ProveedorDeDatos
         End Get
         Set(ByVal value As String)
-            ' Rebuilds the string from Data Source and Provider alone, so any other keys set
+            ' Rebuilds the string from Data Source alone, so any other keys set
             ' through ConnectionString are dropped.
             lcl_ProveedorDeDatos = value
             Dim lcl_ContructorStringBuilder As New OleDb.OleDbConnectionStringBuilder
             lcl_ContructorStringBuilder.DataSource = lcl_DireccionDatos
-            lcl_ContructorStringBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = lcl_ContructorStringBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -434,11 +433,10 @@ Public Class ClsConsultaSaldo
             Return lcl_DireccionDatos
         End Get
         Set(ByVal value As String)
-            ' Same rebuild as ProveedorDeDatos: only the two keys survive.
+            ' Same rebuild as ProveedorDeDatos: only Data Source survives.
             lcl_DireccionDatos = value
             Dim lcl_ContructorStringBuilder As New OleDb.OleDbConnectionStringBuilder
             lcl_ContructorStringBuilder.DataSource = lcl_DireccionDatos
-            lcl_ContructorStringBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = lcl_ContructorStringBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -568,11 +566,13 @@ Public Class ClsConsultaSaldo
         'Cierra el DataAdapter
         oCom.Dispose()
         oCon.Close()
+        If lcl_GuardarFilas = 0 Then Return lcl_GuardarFilas
         'SELECCIONA EL REGISTRO EN EL DATASET Y EL DATATABLE
         Dim lcl_DatosFilas() As System.Data.DataRow
-        ' Expects a row in Datos whose STFI1 matches; with none, indexing element 0 throws. The
-        ' local row is updated even when the database update returned 0.
+        ' Expects a row in Datos whose STFI1 matches; with none, Datos is left unchanged. The
+        ' local row is updated only when the database update affected rows.
         lcl_DatosFilas = Datos.Select("STFI1 = '" & CorrigeDecimal(lcl_STFI1) & "'")
+        If lcl_DatosFilas.Length = 0 Then Return lcl_GuardarFilas
 
         'ACTUALIZA EL DATASET Y EL DATATABLE
         lcl_DatosFilas(0).BeginEdit()
@@ -601,10 +601,10 @@ Public Class ClsConsultaSaldo
 
         'SELECCIONA EL REGISTRO EN EL DATASET Y EL DATATABLE
         Dim lcl_DatosFilas() As System.Data.DataRow
-        ' The first local match is removed whatever the database delete returned.
+        ' The first local match is removed only when the database delete affected rows.
         lcl_DatosFilas = Datos.Select("STFI1 = '" & CorrigeDecimal(lcl_STFI1) & "'")
         'ELIMINA EL REGISTRO EN EL DATASET Y EL DATATABLE
-        Datos.Rows.Remove(lcl_DatosFilas(0))
+        If lcl_RegEliminados > 0 AndAlso lcl_DatosFilas.Length > 0 Then Datos.Rows.Remove(lcl_DatosFilas(0))
         'RETORNA EL NÚMERO DE REGISTROS ELIMINADOS
         Return lcl_RegEliminados
     End Function

@@ -20,15 +20,13 @@ Public Class clsTablaCONFIGP
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' The current row is reloaded before the cache is emptied, so the fields end up holding that
-    ''' row's values. After Datos.Clear, Count is 0, Buscar finds nothing, and Guardar or Eliminar
-    ''' cannot find their cached row until RecargaDatosTabla runs again.
+    ''' The fields are reloaded from the row at the current index, undoing edits made since
+    ''' NuevoRegistro. Datos keeps its rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
 #Region "Funciones de LookUp, Desplazamiento, Carga de Datos, Limpia Datos, Etc"
@@ -1307,7 +1305,7 @@ Public Class clsTablaCONFIGP
     ''' previous position.
     ''' </summary>
     Public Function Buscar(ByVal sValorClave As String) As Integer
-        Dim sFilas() As DataRow = Datos.Select("EMPRESA = '" & sValorClave & "'")
+        Dim sFilas() As DataRow = Datos.Select("EMPRESA = '" & Replace(sValorClave, "'", "''") & "'")
 
         Buscar = sFilas.Count()
         If Buscar > 0 Then CargaDatos(Datos.Rows.IndexOf(sFilas(0)))
@@ -1317,7 +1315,7 @@ Public Class clsTablaCONFIGP
     ''' still parse in the filter expression.
     ''' </summary>
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-        Dim sFilas() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim sFilas() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
 
         Buscar = sFilas.Count()
         If Buscar > 0 Then CargaDatos(Datos.Rows.IndexOf(sFilas(0)))
@@ -1390,10 +1388,10 @@ Public Class clsTablaCONFIGP
     Dim lcl_DireccionDatos As String = ""
     Dim lcl_ProveedorDeDatos As String = ""
     ''' <summary>
-    ''' Setting this rebuilds the connection string from Data Source and Provider alone. Any other
-    ''' keywords set earlier through ConnectionString, such as a database name or credentials, are
-    ''' dropped. For example, after "Data Source=X;Initial Catalog=Y", the result keeps only Data
-    ''' Source=X plus the provider.
+    ''' Setting this rebuilds the connection string from Data Source alone; the provider is kept
+    ''' only in ProveedorDeDatos, as SqlConnection takes no Provider key. Any other keywords set
+    ''' earlier through ConnectionString, such as a database name or credentials, are dropped. For
+    ''' example, after "Data Source=X;Initial Catalog=Y", the result keeps only Data Source=X.
     ''' </summary>
     Property ProveedorDeDatos() As String
         Get
@@ -1404,14 +1402,13 @@ Public Class clsTablaCONFIGP
             Dim Auxi As OleDbConnectionStringBuilder
             Dim Aux As New OleDbConnectionStringBuilder
             Aux.DataSource = lcl_DireccionDatos
-            Aux.Provider = lcl_ProveedorDeDatos
             Auxi = Aux
             lcl_ConnectionString = Auxi.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
     End Property
     ''' <summary>
-    ''' Rebuilds the connection string from these two parts in the same way as ProveedorDeDatos, and
+    ''' Rebuilds the connection string from Data Source in the same way as ProveedorDeDatos, and
     ''' drops every other keyword in the same way.
     ''' </summary>
     Property DireccionDatos() As String
@@ -1423,7 +1420,6 @@ Public Class clsTablaCONFIGP
             Dim Auxi As OleDbConnectionStringBuilder
             Dim Aux As New OleDbConnectionStringBuilder
             Aux.DataSource = lcl_DireccionDatos
-            Aux.Provider = lcl_ProveedorDeDatos
             Auxi = Aux
             lcl_ConnectionString = Auxi.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
@@ -1505,6 +1501,7 @@ Public Class clsTablaCONFIGP
         End Try
         TmpDataAdapter.Dispose()
         oCon.Close()
+        If Agregar = 0 Then Exit Function
         ' An empty cache may have no columns yet, so NewRow would have nothing to fill. The table
         ' is reloaded from the server instead. The cursor then sits on the first row, which need
         ' not be the one just inserted, and the Nuevo flag is left set on this path.
@@ -1647,11 +1644,12 @@ Public Class clsTablaCONFIGP
         End Try
         TmpDataAdapter.Dispose()
         oCon.Close()
+        If Guardar = 0 Then Exit Function
 
-        ' The cached row is found again by EMPRESA, not by lcl_Indice. It must be present in
-        ' Datos: when nothing matches, filas(0) raises IndexOutOfRangeException. This happens, for
-        ' example, after Cancelar has cleared the cache.
-        Dim filas() As DataRow = Datos.Select("EMPRESA = '" & lcl_EMPRESA & "'")
+        ' The cached row is found again by EMPRESA, not by lcl_Indice. When nothing matches, the
+        ' cache is left as it is.
+        Dim filas() As DataRow = Datos.Select("EMPRESA = '" & Replace(lcl_EMPRESA, "'", "''") & "'")
+        If filas.Length = 0 Then Exit Function
         filas(0).BeginEdit()
         filas(0)("EMPRESA") = lcl_EMPRESA
         filas(0)("SERIE") = lcl_SERIE
@@ -1776,17 +1774,15 @@ Public Class clsTablaCONFIGP
             MsgBox(ex.Message)
             Eliminar = 0
         End Try
-        ' The same precondition as in Guardar applies: a cached row with this EMPRESA must exist,
-        ' or filas(0) raises IndexOutOfRangeException.
-        Dim filas() As DataRow = Datos.Select("EMPRESA = '" & lcl_EMPRESA & "'")
+        TmpDataAdapter.Dispose()
+        oCon.Close()
+        ' As in Guardar, the cached row with this EMPRESA is removed only if there is one.
+        Dim filas() As DataRow = Datos.Select("EMPRESA = '" & Replace(lcl_EMPRESA, "'", "''") & "'")
         ' Rows.Remove takes the row out of the cache instead of marking it Deleted. lcl_Indice is
         ' not adjusted. For example, with 3 rows and the cursor on index 2, after the delete only
         ' 2 rows remain, so the cursor points past the end; MovePrevious then goes to index 1. The
         ' lcl_ fields still hold the deleted row's values.
-        Datos.Rows.Remove(filas(0))
-
-        TmpDataAdapter.Dispose()
-        oCon.Close()
+        If Eliminar > 0 AndAlso filas.Length > 0 Then Datos.Rows.Remove(filas(0))
     End Function
     ''' <summary>
     ''' Runs free-form SQL on oCon. A SELECT replaces the cached rows; INSERT, UPDATE and DELETE
@@ -1849,6 +1845,7 @@ Public Class clsTablaCONFIGP
                     MsgBox(ex.Message)
                 End Try
         End Select
+        TmpDataAdapter.SelectCommand.Parameters.Clear()
         TmpDataAdapter.Dispose()
         oCon.Close()
     End Function

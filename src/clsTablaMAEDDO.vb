@@ -265,6 +265,7 @@ Public Class clsTablaMAEDDO
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oDA.SelectCommand.Parameters.Clear()
         oDA.Dispose()
         oCon.Close()
         Return rowsAffected

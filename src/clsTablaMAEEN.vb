@@ -126,6 +126,7 @@ Public Class clsTablaMAEEN
                     MsgBox(ex.Message)
                 End Try
         End Select
+        oDA.SelectCommand.Parameters.Clear()
         oDA.Dispose()
         oCon.Close()
         Return rowsAffected

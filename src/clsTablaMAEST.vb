@@ -92,10 +92,8 @@ Public Class clsTablaMAEST
     Sub Cancelar()
 		lcl_Nuevo = False
 		LimpiaDatos()
-		' The current row is reloaded into the fields before Datos is emptied. Afterwards the
-		' table is empty, but the fields and the index still describe the last position.
+		' The current row is reloaded into the fields; Datos keeps its rows.
 		CargaDatos(lcl_Indice)
-		Datos.Clear()
 	End Sub
 
 

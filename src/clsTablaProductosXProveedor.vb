@@ -50,14 +50,12 @@ Public Class clsTablaProductosXProveedor
     End Sub
 
     ''' <summary>
-    ''' After this Datos has no rows, so Count is 0 until RecargaDatosTabla runs. The fields keep
-    ''' the values of the row loaded just before the clear.
+    ''' The fields are reloaded from the current row; Datos keeps its rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     Public ReadOnly Property Count() As Integer
@@ -382,6 +380,7 @@ Public Class clsTablaProductosXProveedor
         End With
         lcl_Adapter.Dispose()
         oCon.Close()
+        If lcl_Registros = 0 Then Return lcl_Registros
 
         Dim lcl_Reg As DataRow
 
@@ -436,10 +435,12 @@ Public Class clsTablaProductosXProveedor
         End With
         lcl_Adapter.Dispose()
         oCon.Close()
+        If lcl_Registros = 0 Then Return lcl_Registros
 
         Dim lcl_Reg As DataRow()
-        ' Expects Datos to hold a row with this CODIGO. An empty result makes lcl_Reg(0) throw.
+        ' Expects Datos to hold a row with this CODIGO. An empty result leaves Datos unchanged.
         lcl_Reg = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
+        If lcl_Reg.Length = 0 Then Return lcl_Registros
 
         lcl_Reg(0).BeginEdit()
         lcl_Reg(0).Item("CODIGO") = lcl_CODIGO
@@ -467,12 +468,12 @@ Public Class clsTablaProductosXProveedor
             MsgBox(ex.Message)
             lcl_Registros = 0
         End Try
-        ' Expects Datos to hold a row with this CODIGO. The local row is removed whatever the
-        ' database returned, and CantidadRegistros is not updated.
-        Dim lcl_Reg = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
-        Datos.Rows.Remove(lcl_Reg(0))
         lcl_Adapter.Dispose()
         oCon.Close()
+        ' The local row with this CODIGO is removed only when the database deleted rows, and
+        ' CantidadRegistros is not updated.
+        Dim lcl_Reg = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
+        If lcl_Registros > 0 AndAlso lcl_Reg.Length > 0 Then Datos.Rows.Remove(lcl_Reg(0))
         Return lcl_Registros
 
     End Function
@@ -539,6 +540,7 @@ Public Class clsTablaProductosXProveedor
             End Select
 
         End With
+        lcl_Adapter.SelectCommand.Parameters.Clear()
         lcl_Adapter.Dispose()
         oCon.Close()
         Return Registros

@@ -60,14 +60,12 @@ Public Class clsTablaProveedorAtencion
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' The current row is reloaded before Datos is emptied, so the fields keep that row. Navigation
-    ''' finds no rows until RecargaDatosTabla runs again.
+    ''' The fields are reloaded from the current row, and Datos keeps its rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -254,7 +252,7 @@ Public Class clsTablaProveedorAtencion
         Return iCountRegistros
     End Function
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-        Dim MiFiltro() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim MiFiltro() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Dim iCountRegistros As Integer = MiFiltro.Count
         If iCountRegistros > 0 Then CargaDatos(Datos.Rows.IndexOf(MiFiltro(0)))
         Return iCountRegistros
@@ -348,8 +346,9 @@ Public Class clsTablaProveedorAtencion
         oCon.Close()
         If iRet = 0 Then Return iRet
         ' Mirrors the update into the cached row and accepts it, so Datos holds no pending
-        ' changes. MiFiltro(0) throws if no cached row has this code.
+        ' changes. Datos is left as it is if no cached row has this code.
         Dim MiFiltro() As DataRow = Datos.Select("CODIGO = '" & Replace(lcl_CODIGO, "'", "''") & "'")
+        If MiFiltro.Length = 0 Then Return iRet
         With MiFiltro(0)
             .BeginEdit()
             .Item("CODIGO") = lcl_CODIGO

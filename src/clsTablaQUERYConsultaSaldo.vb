@@ -382,13 +382,12 @@ Public Class clsTablaQUERYConsultaSaldo
             ProveedorDeDatos = lcl_ProveedorDeDatos
         End Get
         Set(ByVal Valor As String)
-            ' The connection string is rebuilt from Provider and Data Source only, so any other
+            ' The connection string is rebuilt from Data Source only, so any other
             ' key from an earlier ConnectionString is dropped.
             Dim Con As System.Data.OleDb.OleDbConnectionStringBuilder
             lcl_ProveedorDeDatos = Valor
             Con = New System.Data.OleDb.OleDbConnectionStringBuilder()
             Con.DataSource = lcl_DireccionDatos
-            Con.Provider = lcl_ProveedorDeDatos
             lcl_connectionstring = Con.ConnectionString
             oCon.ConnectionString = lcl_connectionstring
         End Set
@@ -399,13 +398,12 @@ Public Class clsTablaQUERYConsultaSaldo
             DireccionDatos = lcl_DireccionDatos
         End Get
         Set(ByVal Valor As String)
-            ' The connection string is rebuilt from Provider and Data Source only, so any other
+            ' The connection string is rebuilt from Data Source only, so any other
             ' key from an earlier ConnectionString is dropped.
             Dim Con As System.Data.OleDb.OleDbConnectionStringBuilder
             lcl_DireccionDatos = Valor
             Con = New System.Data.OleDb.OleDbConnectionStringBuilder()
             Con.DataSource = lcl_DireccionDatos
-            Con.Provider = lcl_ProveedorDeDatos
             lcl_connectionstring = Con.ConnectionString
             oCon.ConnectionString = lcl_connectionstring
         End Set
@@ -497,9 +495,10 @@ Public Class clsTablaQUERYConsultaSaldo
         End Try
         dAdap.Dispose()
         oCon.Close()
-        ' The current IDMAEDDO must exist in Datos; with no match, dRows(0) throws. AcceptChanges
+        ' The current IDMAEDDO should exist in Datos; with no match, Datos is left as is. AcceptChanges
         ' keeps the edited row from showing as modified.
         dRows = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
+        If dRows.Length = 0 Then Return vResp
         dRows(0).BeginEdit()
         dRows(0).Item("IDMAEDDO") = lcl_IDMAEDDO
         dRows(0).Item("TIPO") = lcl_TIPO
@@ -530,11 +529,11 @@ Public Class clsTablaQUERYConsultaSaldo
             oCon.Close()
             Return vResp
         End Try
-        ' The current IDMAEDDO must exist in Datos, or dRows(0) throws.
-        dRows = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
-        Datos.Rows.Remove(dRows(0))
         dAdap.Dispose()
         oCon.Close()
+        ' The row with the current IDMAEDDO is removed from Datos only when the delete affected rows.
+        dRows = Datos.Select("IDMAEDDO = '" & lcl_IDMAEDDO & "'")
+        If vResp > 0 AndAlso dRows.Length > 0 Then Datos.Rows.Remove(dRows(0))
         Return vResp
     End Function
 

@@ -294,11 +294,10 @@ Public Class clsTablaQUERYLOGIN
         End Get
         Set(ByVal Ubicacion As String)
             lcl_DireccionDatos = Ubicacion
-            ' Rebuilds the string from Provider and the new DataSource alone, so any other keys
+            ' Rebuilds the string from the new DataSource alone, so any other keys
             ' set through ConnectionString are dropped.
             Dim backupCnx As New OleDbConnectionStringBuilder
             backupCnx.DataSource = lcl_DireccionDatos
-            backupCnx.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = backupCnx.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -413,10 +412,11 @@ Public Class clsTablaQUERYLOGIN
         End Try
         oCmd.Dispose()
         oCon.Close()
-        ' The cached row is rewritten even when the update failed or hit 0 rows. AcceptChanges
-        ' leaves it Unchanged. If no cached row has this KOFU, dr(0) throws
-        ' IndexOutOfRangeException.
+        If rResult = 0 Then Return rResult
+        ' The cached row is rewritten only when the update hit rows. AcceptChanges
+        ' leaves it Unchanged. If no cached row has this KOFU, Datos is left as it is.
         dr = Datos.Select("KOFU = '" & Replace(lcl_KOFU, "'", "''") & "'")
+        If dr.Length = 0 Then Return rResult
         With dr(0)
             .BeginEdit()
             'clsPropiedades
@@ -451,12 +451,12 @@ Public Class clsTablaQUERYLOGIN
         End Try
 
 
-        ' The cached row is removed whatever the delete returned. The key must still be present in
+        ' The cached row is removed only when the delete hit rows and the key is present in
         ' Datos.
         oCmd.Dispose()
         oCon.Close()
         Dim dr() As DataRow = Datos.Select("KOFU = '" & Replace(lcl_KOFU, "'", "''") & "'")
-        Datos.Rows.Remove(dr(0))
+        If rResult > 0 AndAlso dr.Length > 0 Then Datos.Rows.Remove(dr(0))
         Eliminar = rResult
     End Function
 

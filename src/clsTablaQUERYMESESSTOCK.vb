@@ -95,10 +95,8 @@ Public Class clsTablaQUERYMESESSTOCK
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
-        ' The current row is loaded before Datos is cleared, so the fields keep that row's values
-        ' while the table itself is left empty.
+        ' The current row is reloaded into the fields, and Datos keeps its rows.
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     Public ReadOnly Property Count() As Integer
@@ -302,7 +300,7 @@ Public Class clsTablaQUERYMESESSTOCK
     End Property
 
     Public Sub GuardaMediaMeses(ByVal Codigo As String, ByVal Sucursal As String)
-        Dim Tempo() As DataRow = Datos.Select("KOPR = '" & Codigo & "' AND KOSU = '" & Sucursal & "'")
+        Dim Tempo() As DataRow = Datos.Select("KOPR = '" & Replace(Codigo, "'", "''") & "' AND KOSU = '" & Replace(Sucursal, "'", "''") & "'")
         ' Throws when no row matches. AcceptChanges leaves the row Unchanged, so the new MEDIA and
         ' MESES exist only in Datos and no data adapter update will send them.
         Tempo(0).BeginEdit()
@@ -313,7 +311,7 @@ Public Class clsTablaQUERYMESESSTOCK
     End Sub
 
     Public Sub GuardaMediaMeses()
-        Dim Tempo() As DataRow = Datos.Select("KOPR = '" & lcl_KOPR & "' AND KOSU = '" & lcl_KOSU & "'")
+        Dim Tempo() As DataRow = Datos.Select("KOPR = '" & Replace(lcl_KOPR, "'", "''") & "' AND KOSU = '" & Replace(lcl_KOSU, "'", "''") & "'")
         Tempo(0).BeginEdit()
         Tempo(0).Item("MEDIA") = lcl_MEDIA
         Tempo(0).Item("MESES") = lcl_MESES
@@ -390,11 +388,10 @@ Public Class clsTablaQUERYMESESSTOCK
         End Get
         Set(ByVal vNewValue As String)
             lcl_DireccionDatos = vNewValue
-            ' The connection string is rebuilt from just the data source and provider, so any
+            ' The connection string is rebuilt from just the data source, so any
             ' other keywords set earlier are dropped.
             Dim VConStringBuilder As New OleDb.OleDbConnectionStringBuilder
             VConStringBuilder.DataSource = lcl_DireccionDatos
-            VConStringBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = VConStringBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -412,7 +409,7 @@ Public Class clsTablaQUERYMESESSTOCK
     Public Function Buscar(ByVal sValorClave As String) As Integer
         ' Returns how many rows match and loads the first one into the fields. lcl_Indice is not
         ' changed, so MoveNext and MovePrevious go on from the earlier position.
-        Dim Tempo() As DataRow = Datos.Select("KOPR = '" & sValorClave & "'")
+        Dim Tempo() As DataRow = Datos.Select("KOPR = '" & Replace(sValorClave, "'", "''") & "'")
         Dim ValorRetorno As Integer = Tempo.Count
         If Tempo.Count > 0 Then CargaDatos(Datos.Rows.IndexOf(Tempo(0)))
         Return ValorRetorno
@@ -420,7 +417,7 @@ Public Class clsTablaQUERYMESESSTOCK
     End Function
 
     Public Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
-        Dim Tempo() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim Tempo() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
 
         Dim ValorRetorno As Integer = Tempo.Count
         If Tempo.Count > 0 Then

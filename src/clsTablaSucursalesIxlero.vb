@@ -61,9 +61,7 @@ Public Class clsTablaSucursalesIxlero
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        ' Fields are restored from the current row before Datos is emptied, so Count returns 0
-        ' afterwards until the table is reloaded.
-        Datos.Clear()
+        ' Fields are reloaded from the current row; Datos keeps its rows.
     End Sub
 
     Public ReadOnly Property Count() As Integer
@@ -486,10 +484,12 @@ Public Class clsTablaSucursalesIxlero
 
         odt.Dispose()
         oCon.Close()
+        If Resultado = 0 Then Return Resultado
 
         ' Expects a row with the record's loaded CODIGO already in Datos; only the first match is
         ' refreshed.
         oDr = Datos.Select("CODIGO = '" & Replace(sClave, "'", "''") & "'")
+        If oDr.Length = 0 Then Return Resultado
 
         oDr(0).BeginEdit()
         oDr(0).Item("CODIGO") = lcl_CODIGO

@@ -78,9 +78,7 @@ Public Class clsTablaTABBO
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        ' Cached rows are emptied after the fields are reloaded, so navigation and Buscar find
-        ' nothing until RecargaDatosTabla or a select through EjecutaQry fills Datos again.
-        Datos.Clear()
+        ' The fields are reloaded from the current row; Datos keeps its cached rows.
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -590,7 +588,7 @@ Public Class clsTablaTABBO
     ''' </summary>
     Public Overloads Function Buscar(ByVal sValorClave As String) As Integer
         Dim aResultados() As DataRow
-        aResultados = Datos.Select("KOSU = '" & sValorClave & "' ")
+        aResultados = Datos.Select("KOSU = '" & Replace(sValorClave, "'", "''") & "' ")
         Buscar = aResultados.Count
         If Buscar > 0 Then CargaDatos(Datos.Rows.IndexOf(aResultados(0)))
     End Function
@@ -598,7 +596,7 @@ Public Class clsTablaTABBO
     Public Overloads Function Buscar(ByVal sValorClave As String, ByVal sCampo As String) As Integer
 
         Dim aResultados() As DataRow
-        aResultados = Datos.Select(sCampo & " = '" & sValorClave & "'")
+        aResultados = Datos.Select(sCampo & " = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = aResultados.Count
         If Buscar > 0 Then CargaDatos(Datos.Rows.IndexOf(aResultados(0)))
     End Function
@@ -768,10 +766,11 @@ Public Class clsTablaTABBO
 
         oCmd.Dispose()
         oCon.Close()
+        If Guardar = 0 Then Return Guardar
 
         Dim Dr() As DataRow
         ' The cached row is located by the same KOSU value the UPDATE used.
-        Dr = Datos.Select("KOSU = '" & lcl_KOSU & "'")
+        Dr = Datos.Select("KOSU = '" & Replace(lcl_KOSU, "'", "''") & "'")
         If Dr.Length = 0 Then Return Guardar
         Dr(0).BeginEdit()
         Dr(0).Item("EMPRESA") = lcl_EMPRESA
@@ -821,12 +820,12 @@ Public Class clsTablaTABBO
             Eliminar = 0
         End Try
 
-        Dim Dr() As DataRow
-        Dr = Datos.Select("KOSU = '" & lcl_KOSU & "'")
-        If Dr.Length > 0 Then Datos.Rows.Remove(Dr(0))
-
         oCmd.Dispose()
         oCon.Close()
+
+        Dim Dr() As DataRow
+        Dr = Datos.Select("KOSU = '" & Replace(lcl_KOSU, "'", "''") & "'")
+        If Eliminar > 0 AndAlso Dr.Length > 0 Then Datos.Rows.Remove(Dr(0))
     End Function
 
     Public Function EjecutaQry(ByVal StringQry As String) As Integer

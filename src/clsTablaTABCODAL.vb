@@ -88,14 +88,13 @@ Public Class clsTablaTABCODAL
     End Sub
 
     ''' <summary>
-    ''' The current row is reloaded into the fields and then Datos is emptied. The fields keep that
-    ''' row while Count drops to 0, and lcl_Indice is left as it was.
+    ''' The current row is reloaded into the fields; Datos keeps its rows and lcl_Indice is left
+    ''' as it was.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
 
@@ -522,7 +521,7 @@ Public Class clsTablaTABCODAL
         ' The first match is loaded into the fields but lcl_Indice is not moved, so MoveNext
         ' continues from the previous position. Returns the number of matches; with 0 the fields
         ' are untouched.
-        RowsEncontradas = Datos.Select("KOPRAL = '" & sValorClave & "'")
+        RowsEncontradas = Datos.Select("KOPRAL = '" & Replace(sValorClave, "'", "''") & "'")
         NumeroDeRows = RowsEncontradas.Count
         If NumeroDeRows > 0 Then CargaDatos(Datos.Rows.IndexOf(RowsEncontradas(0)))
         Return NumeroDeRows
@@ -534,7 +533,7 @@ Public Class clsTablaTABCODAL
 
         ' The column name is bracketed so names with spaces or reserved words are accepted by the
         ' DataTable filter syntax.
-        RowsEncontradas = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        RowsEncontradas = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         NumeroDeRows = RowsEncontradas.Count
         If NumeroDeRows > 0 Then CargaDatos(Datos.Rows.IndexOf(RowsEncontradas(0)))
         Return NumeroDeRows
@@ -793,7 +792,7 @@ Public Class clsTablaTABCODAL
         If Datos.Rows.Count > 0 Then
             ' Only the first in-memory row with this KOPRAL is updated, whatever its KOEN.
             ' AcceptChanges marks it unchanged because the database already holds these values.
-            RowsEncontradas = Datos.Select("KOPRAL = '" & lcl_KOPRAL & "'")
+            RowsEncontradas = Datos.Select("KOPRAL = '" & Replace(lcl_KOPRAL, "'", "''") & "'")
             If RowsEncontradas.Length = 0 Then Exit Function
             RowsEncontradas(0).BeginEdit()
             RowsEncontradas(0)("KOPRAL") = lcl_KOPRAL
@@ -864,7 +863,7 @@ Public Class clsTablaTABCODAL
             Exit Function
         End Try
 
-        RowsEncontradas = Datos.Select("KOPRAL = '" & lcl_KOPRAL & "'")
+        RowsEncontradas = Datos.Select("KOPRAL = '" & Replace(lcl_KOPRAL, "'", "''") & "'")
         ' Remove drops the row outright instead of marking it deleted, so nothing is left pending
         ' in Datos. Only the first match is removed.
         If RowsEncontradas.Length > 0 Then Datos.Rows.Remove(RowsEncontradas(0))

@@ -165,8 +165,8 @@ Public Class clsTablaTABFM
         Set(ByVal ConnString As String)
             lcl_ConnectionString = ConnString
             ' Provider and Data Source are read out of the string and kept. The ProveedorDeDatos
-            ' and DireccionDatos setters rebuild the whole connection string from only these two
-            ' keys, so any other keys are dropped.
+            ' and DireccionDatos setters rebuild the whole connection string from Data Source
+            ' only, so any other keys are dropped.
             Dim oConStrBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder(ConnString)
             lcl_ProveedorDeDatos = oConStrBuilder.Provider
             lcl_DireccionDatos = oConStrBuilder.DataSource
@@ -186,7 +186,6 @@ Public Class clsTablaTABFM
             Dim oConStrBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder()
             lcl_ProveedorDeDatos = sProveedor
             oConStrBuilder.DataSource = lcl_DireccionDatos
-            oConStrBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oConStrBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -199,7 +198,6 @@ Public Class clsTablaTABFM
             Dim oConStrBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder()
             lcl_DireccionDatos = sDireccion
             oConStrBuilder.DataSource = lcl_DireccionDatos
-            oConStrBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = oConStrBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -216,9 +214,9 @@ Public Class clsTablaTABFM
     Public Function Buscar(ByVal sValorClave As String) As Integer
         Dim oResultado As DataRow()
         Dim iCantidadFilas As Integer = 0
-        ' The key is placed inside single quotes of a DataTable filter expression, so it must not
-        ' contain a single quote.
-        oResultado = Me.Datos.Select("KOFM = '" & sValorClave & "'")
+        ' The key is placed inside single quotes of a DataTable filter expression, so its single
+        ' quotes are doubled.
+        oResultado = Me.Datos.Select("KOFM = '" & Replace(sValorClave, "'", "''") & "'")
         iCantidadFilas = oResultado.Count
         ' Only the first match is loaded into the fields, and Indice is not moved to it. The
         ' return value counts every match.
@@ -229,7 +227,7 @@ Public Class clsTablaTABFM
         Dim oResultado As DataRow()
         Dim iCantidadFilas As Integer = 0
         ' The field name is bracketed so names with spaces still form a valid column reference.
-        oResultado = Me.Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        oResultado = Me.Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         iCantidadFilas = oResultado.Count
         If iCantidadFilas > 0 Then CargaDatos(Datos.Rows.IndexOf(oResultado(0)))
         Return iCantidadFilas
@@ -337,10 +335,11 @@ Public Class clsTablaTABFM
         End Try
         odtaTablas.Dispose()
         oCon.Close()
+        If iResultadoConsulta = 0 Then Return iResultadoConsulta
 
         ' The cached row is the one with the same KOFM the UPDATE matched on. AcceptChanges marks
         ' it unchanged, so the cache holds no pending edits.
-        vDatosFila = Me.Datos.Select("KOFM = '" & lcl_KOFM & "'")
+        vDatosFila = Me.Datos.Select("KOFM = '" & Replace(lcl_KOFM, "'", "''") & "'")
         If vDatosFila.Length = 0 Then Return iResultadoConsulta
         vDatosFila(0).BeginEdit()
         vDatosFila(0).Item("KOFM") = lcl_KOFM
@@ -367,9 +366,9 @@ Public Class clsTablaTABFM
             iResultadoConsulta = 0
         End Try
 
-        ' The cached row is removed by the same key, whatever number the DELETE returned.
-        vDatosFila = Me.Datos.Select("KOFM = '" & lcl_KOFM & "'")
-        If vDatosFila.Length > 0 Then Me.Datos.Rows.Remove(vDatosFila(0))
+        ' The cached row is removed by the same key, only when the DELETE affected rows.
+        vDatosFila = Me.Datos.Select("KOFM = '" & Replace(lcl_KOFM, "'", "''") & "'")
+        If iResultadoConsulta > 0 AndAlso vDatosFila.Length > 0 Then Me.Datos.Rows.Remove(vDatosFila(0))
         odtaTablas.Dispose()
         oCon.Close()
         Return iResultadoConsulta

@@ -341,10 +341,12 @@ Public Class clsTablaTABHF
         End Try
         oDA.Dispose()
         oCon.Close()
-        ' This lookup requires a row with the KOHF last loaded or saved already in Datos; with no
-        ' match, actualRow(0) throws after the database update has already run.
+        If rowsAffected = 0 Then Return rowsAffected
+        ' This lookup expects a row with the KOHF last loaded or saved already in Datos; with no
+        ' match, Datos is left as it is after the database update has already run.
         Dim actualRow() As DataRow = Datos.Select("KOHF = '" & Replace(If(lcl_KOHFOriginal, ""), "'", "''") _
                                   & "'")
+        If actualRow.Length = 0 Then Return rowsAffected
         actualRow(0).BeginEdit()
         actualRow(0).Item("KOFM") = lcl_KOFM
         actualRow(0).Item("KOPF") = lcl_KOPF
@@ -370,12 +372,12 @@ Public Class clsTablaTABHF
             MsgBox(ex.Message)
             rowsAffected = 0
         End Try
-        ' Like Guardar, this requires a row with the current KOHF in Datos. The local row is
-        ' removed only when the delete affected a row.
+        ' The local row is removed only when the delete affected a row and a row with the
+        ' current KOHF is in Datos.
         oDA.Dispose()
         oCon.Close()
         Dim actualRow() As DataRow = Datos.Select("KOHF = '" & Replace(lcl_KOHF, "'", "''") & "'")
-        If rowsAffected > 0 Then Datos.Rows.Remove(actualRow(0))
+        If rowsAffected > 0 AndAlso actualRow.Length > 0 Then Datos.Rows.Remove(actualRow(0))
         Return rowsAffected
     End Function
     Public Function EjecutaQry(ByVal StringQry As String) As Integer

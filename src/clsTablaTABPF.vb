@@ -200,11 +200,10 @@ Public Class clsTablaTABPF
         End Get
         Set(ByVal Value As String)
             lcl_ProveedorDeDatos = Value
-            ' The string is rebuilt from only the provider and data source, so any other keywords
+            ' The string is rebuilt from only the data source, so any other keywords
             ' in the previous connection string are dropped.
             Dim builder As New System.Data.OleDb.OleDbConnectionStringBuilder
             builder.DataSource = lcl_DireccionDatos
-            builder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = builder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -388,12 +387,14 @@ Public Class clsTablaTABPF
         End Try
         oCmd.Dispose()
         oCon.Close()
+        If i = 0 Then Return i
         'Actualizamos la Tabla (Datos) asociada
         Dim Filas() As DataRow
 
-        ' Expects a row with this KOPF already loaded in Datos; with none, Filas(0) throws after
-        ' the database write has already run.
+        ' Expects a row with this KOPF already loaded in Datos; with none, Datos is left as it
+        ' is after the database write has already run.
         Filas = Datos.Select("KOPF = '" & Replace(lcl_KOPF, "'", "''") & "'")
+        If Filas.Length = 0 Then Return i
         Filas(0).BeginEdit()
         Filas(0)("KOFM") = lcl_KOFM
         Filas(0)("KOPF") = lcl_KOPF
@@ -424,10 +425,10 @@ Public Class clsTablaTABPF
         oCon.Close()
         'Actualizamos la Tabla (Datos) asociada
         Dim Filas() As DataRow
-        ' Same precondition as in Guardar: the deleted code must be present in Datos, or Filas(0)
-        ' throws after the connection has been closed.
+        ' The cached row is removed only when the delete hit rows and the code is present in
+        ' Datos.
         Filas = Datos.Select("KOPF = '" & Replace(lcl_KOPF, "'", "''") & "'")
-        Datos.Rows.Remove(Filas(0))
+        If i > 0 AndAlso Filas.Length > 0 Then Datos.Rows.Remove(Filas(0))
 
 
         Return i

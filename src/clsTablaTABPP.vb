@@ -635,7 +635,7 @@ Public Class clsTablaTABPP
     End Function
 
     ''' <summary>
-    ''' The current KOLT must exist in Datos, or drResultados(0) throws after the database delete.
+    ''' The row with the current KOLT is removed from Datos only when the database delete affected rows.
     ''' lcl_Indice and the fields are not adjusted, so reposition afterwards.
     ''' </summary>
     Public Function Eliminar() As Integer
@@ -652,15 +652,14 @@ Public Class clsTablaTABPP
             MsgBox(exp.Message)
             Eliminar = 0
         End Try
-
-        'Eliminamos el Registro del DataTable
-        Dim drResultados() As DataRow
-        drResultados = Datos.Select("KOLT = '" & lcl_KOLT & "'")
-        If Eliminar > 0 Then Datos.Rows.Remove(drResultados(0))
-
         daDataAdapter.Dispose()
         ' Cerramos la conexion
         oCon.Close()
+
+        'Eliminamos el Registro del DataTable
+        Dim drResultados() As DataRow
+        drResultados = Datos.Select("KOLT = '" & Replace(lcl_KOLT, "'", "''") & "'")
+        If Eliminar > 0 AndAlso drResultados.Length > 0 Then Datos.Rows.Remove(drResultados(0))
 
     End Function
 

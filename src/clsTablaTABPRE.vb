@@ -109,14 +109,12 @@ Public Class clsTablaTABPRE
         LimpiaDatos()
     End Sub
     ''' <summary>
-    ''' Reloads the fields of the current index, then empties Datos. After this, Count is 0 until
-    ''' RecargaDatosTabla runs again.
+    ''' Reloads the fields of the current index. Datos keeps its rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
     ''' <summary>
     ''' Read live from Datos, unlike CantidadRegistros, which changes only on a reload or a
@@ -575,11 +573,10 @@ Public Class clsTablaTABPRE
         End Get
         Set(ByVal Value As String)
             lcl_ProveedorDeDatos = Value
-            ' The string is rebuilt from just Provider and Data Source, so any other keys set
-            ' earlier are dropped.
+            ' The string is rebuilt from just Data Source, so any other keys set earlier are
+            ' dropped.
             Dim cnBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder
             cnBuilder.DataSource = lcl_DireccionDatos
-            cnBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = cnBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -590,11 +587,10 @@ Public Class clsTablaTABPRE
         End Get
         Set(ByVal Value As String)
             lcl_DireccionDatos = Value
-            ' The string is rebuilt from the two parts alone, so any other keys are dropped, as in
+            ' The string is rebuilt from Data Source alone, so any other keys are dropped, as in
             ' ProveedorDeDatos.
             Dim cnBuilder As New System.Data.OleDb.OleDbConnectionStringBuilder
             cnBuilder.DataSource = lcl_DireccionDatos
-            cnBuilder.Provider = lcl_ProveedorDeDatos
             lcl_ConnectionString = cnBuilder.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
         End Set
@@ -618,7 +614,7 @@ Public Class clsTablaTABPRE
     Public Function Buscar(ByVal sValorClave As String) As Integer
         Dim dRows() As DataRow
         Dim lResult As Integer
-        dRows = Datos.Select("KOPR = '" & sValorClave & "'")
+        dRows = Datos.Select("KOPR = '" & Replace(sValorClave, "'", "''") & "'")
         lResult = dRows.Count
         If lResult > 0 Then
             CargaDatos(Datos.Rows.IndexOf(dRows(0)))
@@ -630,7 +626,7 @@ Public Class clsTablaTABPRE
         Dim lResult As Integer
         ' The field name is bracketed so names holding spaces or symbols still parse in the
         ' filter.
-        dRows = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        dRows = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         lResult = dRows.Count
         If lResult > 0 Then
             CargaDatos(Datos.Rows.IndexOf(dRows(0)))
@@ -837,9 +833,9 @@ Public Class clsTablaTABPRE
         If Guardar = 0 Then Exit Function
 
         ' KOPR alone is enough to find the local row because RecargaDatosTabla loads only the rows
-        ' of the list in CodigoLista. The current KOPR must be present in Datos, or fRows(0)
-        ' fails.
-        Dim fRows As DataRow() = Datos.Select("KOPR = '" & lcl_KOPR & "'")
+        ' of the list in CodigoLista. If the current KOPR is not in Datos, no local row is changed.
+        Dim fRows As DataRow() = Datos.Select("KOPR = '" & Replace(lcl_KOPR, "'", "''") & "'")
+        If fRows.Length = 0 Then Exit Function
         fRows(0).BeginEdit()
         fRows(0).Item("KOLT") = If(lcl_CodigoLista, "")
         fRows(0).Item("KOPR") = lcl_KOPR
@@ -869,7 +865,7 @@ Public Class clsTablaTABPRE
         oCmd.Dispose()
         oCon.Close()
         ' The local row is found by KOPR only, which holds because Datos carries a single list.
-        Dim fRows As DataRow() = Datos.Select("KOPR = '" & lcl_KOPR & "'")
+        Dim fRows As DataRow() = Datos.Select("KOPR = '" & Replace(lcl_KOPR, "'", "''") & "'")
         If Eliminar > 0 AndAlso fRows.Length > 0 Then
             Datos.Rows.Remove(fRows(0))
         End If

@@ -260,7 +260,7 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
     End Function
     Function Buscar(sValorClave As String, sCampo As String) As Integer
         Buscar = 0
-        Dim r = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim r = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Buscar = r.Count()
         If Buscar > 0 Then
             CargaDatos(Datos.Rows.IndexOf(r(0)))
@@ -355,6 +355,7 @@ Public Class clsTablaTABRU 'Tablas de Cod. de Unidades de Medidas
         End Try
         da.Dispose()
         oCon.Close()
+        If Guardar = 0 Then Exit Function
         Dim rs() As DataRow = Datos.Select("KORU = '" & Replace(lcl_KORU, "'", "''") & "'")
         If rs.Length = 0 Then Exit Function
         rs(0).BeginEdit()

@@ -63,15 +63,13 @@ Public Class clsTablaTABTIDO
     End Sub
 
     ''' <summary>
-    ''' Order matters: the current row is reloaded before Datos is cleared. After this Count is 0
-    ''' and navigation finds no rows until RecargaDatosTabla is called again.
+    ''' The current row is reloaded into the fields; Datos keeps its rows.
     ''' </summary>
     Public Sub Cancelar()
 
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
 
     End Sub
 
@@ -422,7 +420,6 @@ Public Class clsTablaTABTIDO
             Dim Conn As New OleDb.OleDbConnectionStringBuilder
 
             Conn.DataSource = lcl_DireccionDatos
-            Conn.Provider = lcl_ProveedorDeDatos
 
             lcl_ConnectionString = Conn.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
@@ -442,7 +439,6 @@ Public Class clsTablaTABTIDO
             Dim Conn As New OleDb.OleDbConnectionStringBuilder
 
             Conn.DataSource = lcl_DireccionDatos
-            Conn.Provider = lcl_ProveedorDeDatos
 
             lcl_ConnectionString = Conn.ConnectionString
             oCon.ConnectionString = lcl_ConnectionString
@@ -472,7 +468,7 @@ Public Class clsTablaTABTIDO
 
         'Busca el indice en el cual se encuentra el valor clave
         'paso el campoClave hardcodeado
-        Dim foundR() As DataRow = Datos.Select("TIDO = '" & sValorClave & "'")
+        Dim foundR() As DataRow = Datos.Select("TIDO = '" & Replace(sValorClave, "'", "''") & "'")
         Dim iEncontrados As Integer = foundR.Count
 
         'Si encuentra entonces carga todos los datos al objeto
@@ -486,7 +482,7 @@ Public Class clsTablaTABTIDO
 
         'Busca el indice en el cual se encuentra el valor clave
         'paso el campoClave hardcodeado
-        Dim foundR() As DataRow = Datos.Select("[" & sCampo & "] = '" & sValorClave & "'")
+        Dim foundR() As DataRow = Datos.Select("[" & sCampo & "] = '" & Replace(sValorClave, "'", "''") & "'")
         Dim iEncontrados As Integer = foundR.Count
 
         'Si encuentra entonces carga todos los datos al objeto
@@ -618,6 +614,7 @@ Public Class clsTablaTABTIDO
         End With
 
         oCon.Close()
+        If Agregar = 0 Then Exit Function
 
         'Recargamos los datos de la tabla
         If Datos.Rows.Count = 0 Then
@@ -718,11 +715,12 @@ Public Class clsTablaTABTIDO
         End With
 
         oCon.Close()
+        If Guardar = 0 Then Exit Function
 
-        ' Needs at least one row in Datos with the current TIDO, because index 0 of the result is
-        ' written without a check. AcceptChanges then marks the row as unchanged so it does not
-        ' show as a pending edit.
-        oVoucherDetallado = Datos.Select("TIDO = '" & lcl_TIDO & "'")
+        ' Without a row in Datos with the current TIDO the cache is left as it is. AcceptChanges
+        ' then marks the row as unchanged so it does not show as a pending edit.
+        oVoucherDetallado = Datos.Select("TIDO = '" & Replace(lcl_TIDO, "'", "''") & "'")
+        If oVoucherDetallado.Length = 0 Then Exit Function
 
         'Se actualiza el dataTable de la clase para no hacernos nuevamente la consulta ala BD
         oVoucherDetallado(0).BeginEdit()
@@ -765,14 +763,14 @@ Public Class clsTablaTABTIDO
             Eliminar = 0
         End Try
 
-        ' As in Guardar, the first Datos row with the current TIDO must exist. lcl_Indice is not
-        ' moved, so afterwards it addresses the following row, or lies past the end if the last
-        ' row was removed.
-        oVoucherDetallado = Datos.Select("TIDO = '" & lcl_TIDO & "'")
-        Datos.Rows.Remove(oVoucherDetallado(0))
-
         oDataAdapter.Dispose()
         oCon.Close()
+
+        ' The first Datos row with the current TIDO, if any, is removed. lcl_Indice is not
+        ' moved, so afterwards it addresses the following row, or lies past the end if the last
+        ' row was removed.
+        oVoucherDetallado = Datos.Select("TIDO = '" & Replace(lcl_TIDO, "'", "''") & "'")
+        If Eliminar > 0 AndAlso oVoucherDetallado.Length > 0 Then Datos.Rows.Remove(oVoucherDetallado(0))
 
     End Function
 

@@ -68,14 +68,12 @@ Public Class clsTablaTablaConversiones
     End Sub
 
     ''' <summary>
-    ''' The fields are reloaded from the current row before Datos is emptied, so afterwards Count is
-    ''' 0 until RecargaDatosTabla runs again.
+    ''' The fields are reloaded from the current row; Datos keeps its rows.
     ''' </summary>
     Public Sub Cancelar()
         lcl_Nuevo = False
         LimpiaDatos()
         CargaDatos(lcl_Indice)
-        Datos.Clear()
     End Sub
 
     Public Datos As New DataTable
@@ -476,9 +474,10 @@ Public Class clsTablaTablaConversiones
             .Dispose()
         End With
         oCon.Close()
+        If Guardar = 0 Then Exit Function
         Dim dBuscar() As DataRow
         ' The local row is looked up by the same ID, compared as quoted text.
-        dBuscar = Datos.Select(lcl_CampoClave & " = '" & lcl_ID & "'")
+        dBuscar = Datos.Select(lcl_CampoClave & " = '" & Replace(lcl_ID, "'", "''") & "'")
         If dBuscar.Length = 0 Then Exit Function
         With dBuscar(0)
             .BeginEdit()
@@ -513,11 +512,11 @@ Public Class clsTablaTablaConversiones
                 Eliminar = 0
             End Try
         End With
-        ' The local copy is found by the same ID and removed from Datos.
-        dBuscar = Datos.Select(lcl_CampoClave & " = '" & lcl_ID & "'")
-        If Not bFallo AndAlso dBuscar.Length > 0 Then Datos.Rows.Remove(dBuscar(0))
         data_Adaptador.Dispose()
         oCon.Close()
+        ' The local copy is found by the same ID and removed from Datos.
+        dBuscar = Datos.Select(lcl_CampoClave & " = '" & Replace(lcl_ID, "'", "''") & "'")
+        If Not bFallo AndAlso dBuscar.Length > 0 Then Datos.Rows.Remove(dBuscar(0))
     End Function
 
     ' Public Function para ejecución de consultas
