@@ -44,13 +44,12 @@ Public Class frmCompras
 
         Dim MAEDDO As New clsTablaMAEDDO
 
-        ' Periodo must be month-year text that, with "01-" in front, converts to a date under the
-        ' current culture. Otherwise this assignment throws.
-        FechaIni = "01-" & lcl_Periodo
+        ' Periodo must be MM-yyyy text, as the main list's month columns show it. Otherwise this
+        ' assignment throws.
+        FechaIni = Date.ParseExact("01-" & lcl_Periodo, "dd-MM-yyyy", Globalization.CultureInfo.InvariantCulture)
         Dias = UltDiaMes(FechaIni.Month, FechaIni.Year)
-        ' The end date is the last day of the same month. For a 30-day month, Dias is 30 and the
-        ' text becomes "30-" followed by the period.
-        FechaFin = Dias.ToString & "-" & lcl_Periodo
+        ' The end date is the last day of the same month. For a 30-day month, Dias is 30.
+        FechaFin = New Date(FechaIni.Year, FechaIni.Month, Dias)
 
         MAEDDO.Parametros.Add(New SqlClient.SqlParameter With {.ParameterName = "FechaInicial", .DbType = DbType.Date, .Value = FechaIni})
         MAEDDO.Parametros.Add(New SqlClient.SqlParameter With {.ParameterName = "FechaFinal", .DbType = DbType.Date, .Value = FechaFin})
@@ -139,7 +138,10 @@ Public Class frmCompras
         End Try
         ' CargarDocumento only finds purchase orders (OCC); a delivery-note or invoice number
         ' comes back with no lines and opens nothing.
-        If IsNothing(OC.Lineas) Then Exit Sub
+        If IsNothing(OC.Lineas) Then
+            frmOC.Dispose()
+            Exit Sub
+        End If
 
         tablaRuts = New clsTablaMAEEN
 

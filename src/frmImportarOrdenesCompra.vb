@@ -643,9 +643,9 @@ Public Class frmImportarOrdenesCompra
         i = 4
         For Each ProdItem In ListView1.CheckedItems
             ssheet.Range("A" & i.ToString).Formula = ProdItem.Text
-            ' CDate reads the dd-MM-yyyy text using the current culture's date order. CDbl below
-            ' reads the grouped amount using the current culture's separators.
-            ssheet.Range("B" & i.ToString).Formula = CDate(ProdItem.SubItems(1).Text)
+            ' The date is read back as the dd-MM-yyyy text it was shown in. CDbl below reads the
+            ' grouped amount using the current culture's separators.
+            ssheet.Range("B" & i.ToString).Formula = Date.ParseExact(ProdItem.SubItems(1).Text, "dd-MM-yyyy", Globalization.CultureInfo.InvariantCulture)
             ssheet.Range("C" & i.ToString).Formula = ProdItem.SubItems(2).Text
             ssheet.Range("D" & i.ToString).Formula = ProdItem.SubItems(3).Text
             ssheet.Range("E" & i.ToString).Formula = CDbl(ProdItem.SubItems(4).Text)
