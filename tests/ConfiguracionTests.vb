@@ -218,6 +218,15 @@ Public Class ConfiguracionTests
                           "BODEGA CONCEPCION/SUCURSAL CONCEPCION", "BODEGA TALCA/SUCURSAL TALCA"}, sFilas)
             Assert.Equal("04,02", GCompra.My.MySettings.Default.IgnorarBodegas)
             Assert.Equal({"04", "02"}, BodegasIgnoradas)
+            ' Al abrirla de nuevo vienen marcadas, y aceptar las deja.
+            Dim bMarcadas As New List(Of Boolean)
+            Durante(Sub() oConf.btnIgnorarBodegas.PerformClick(),
+                Sub(f)
+                    bMarcadas.AddRange(CType(f, FrmIgnorarBodegas).ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Checked))
+                    CType(f, FrmIgnorarBodegas).BtnAceptar.PerformClick()
+                End Sub)
+            Assert.Equal({False, True, True, False}, bMarcadas)
+            Assert.Equal("04,02", GCompra.My.MySettings.Default.IgnorarBodegas)
         Finally
             GCompra.My.MySettings.Default.IgnorarBodegas = ""
             GCompra.My.MySettings.Default.Save()

@@ -176,6 +176,7 @@ Public Class InformesTests
     Public Sub ComprasDelPeriodo_NetoIvaBrutoPorProveedor()
         Dim d = Compras(Today.AddDays(-75), Today)
         Assert.Equal({"76222222", "07654321", "76333333", "76111111"}, d.Keys.ToArray())
+        Assert.Empty(Compras(Today.AddYears(-20), Today.AddYears(-20)))
     End Sub
 
     ''' <summary>Una GRC facturada por una FCC del período no se cuenta dos veces; una aún sin facturar, sí.</summary>

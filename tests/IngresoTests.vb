@@ -11,6 +11,17 @@ Public Class IngresoTests
         Assert.Equal(2, oLogin.CmbModalidades.Items.Count)
         Assert.Equal("JPR", Usuario.Codigo)
         oLogin.Close()
+        Sql("UPDATE TABFU SET PWFU = (SELECT PWFU FROM TABFU WHERE KOFU = 'JPR') WHERE KOFU = 'MGO'")
+        Try
+            Usuario = New ClsUsuario
+            oLogin = Abre(Of LoginForm1)()
+            oLogin.PasswordTextBox.Text = "12345"
+            Assert.Equal("JPR", Usuario.Codigo)
+            Assert.Equal(2, oLogin.CmbModalidades.Items.Count)
+            oLogin.Close()
+        Finally
+            Sql("UPDATE TABFU SET PWFU = '1727815192342361836831250' WHERE KOFU = 'MGO'")
+        End Try
     End Sub
 
     <Fact>

@@ -208,6 +208,14 @@ Public Class OrdenesPortalTests
                                     CType(b, FrmBuscarProducto).BtnAceptar.PerformClick()
                                 End Sub, aceptar:=True)
                             Assert.Equal("LATEX BLANCO INTERIOR GALON", oCA.TxtDescripcion.Text)
+                            ' Otro código escrito sobre el cargado se carga con Enter, no se acepta con el anterior.
+                            Dim Escribe = Sub(sCodigo As String)
+                                              oCA.TxtProducto.Text = sCodigo
+                                              Llama(oCA, "TxtProducto_KeyDown", oCA.TxtProducto, New KeyEventArgs(Keys.Enter))
+                                          End Sub
+                            Escribe("PI0002")
+                            Assert.Equal("ESMALTE SINTETICO ROJO 1/4 GALON", oCA.TxtDescripcion.Text)
+                            Escribe("PI0001")
                             oCA.BtnAceptar.PerformClick()
                         End Sub, aceptar:=True)
                     Assert.Equal("PI0001;76333333;False;1;1", Tabcodal())

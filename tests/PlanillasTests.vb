@@ -161,6 +161,7 @@ Public Class PlanillasTests
                       "FE0003;3;3;1;   ;2333.33;20240315;",
                       "FE0002;40;40;1;   ;3250;20240315;"}, File.ReadAllLines(Path.Combine(sCarpeta, "oc_4500123.csv")))
         Assert.Equal(0, oForm.ListView1.Items.Count)
+        Assert.False(oForm.btnGenerar.Enabled)
         oForm.Close()
     End Sub
 
