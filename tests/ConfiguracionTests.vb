@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Trabajos 1, 3, 4, 5 y 6: el arranque con la configuración activa, la ventana de configuración
+''' El arranque con la configuración activa, la ventana de configuración
 ''' y las tablas que abre (sucursales, bodegas ignoradas y conversiones).
 ''' </summary>
 Public Class ConfiguracionTests

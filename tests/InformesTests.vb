@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports NPOI.SS.UserModel
 Imports NPOI.XSSF.UserModel
 
-''' <summary>Trabajos 10 a 13: sobre stock, cardex, compras del período y cartera.</summary>
+''' <summary>Sobre stock, cardex, compras del período y cartera.</summary>
 Public Class InformesTests
 
     Private Shared Function Filas(g As DataGridView) As List(Of DataGridViewRow)
@@ -17,7 +17,7 @@ Public Class InformesTests
         Return oForm
     End Function
 
-    ''' <summary>Trabajo 10 (y 11 desde él): listar, exportar a Excel, doble clic abre el cardex.</summary>
+    ''' <summary>Listar, exportar a Excel, doble clic abre el cardex.</summary>
     <Fact>
     Public Sub SobreStock_ListarExportarYDobleClic()
         Dim oForm = Listado()
@@ -126,7 +126,7 @@ Public Class InformesTests
         oForm.Hide()
     End Sub
 
-    ''' <summary>Trabajo 11: entradas suman, salidas restan, en orden de fecha, hasta la fecha tope.</summary>
+    ''' <summary>Entradas suman, salidas restan, en orden de fecha, hasta la fecha tope.</summary>
     <Fact>
     Public Sub Cardex_SaldoCorrienteHastaLaFecha()
         Conecta()
@@ -171,7 +171,7 @@ Public Class InformesTests
         Return d
     End Function
 
-    ''' <summary>Trabajo 12: neto por proveedor del período, de mayor a menor bruto.</summary>
+    ''' <summary>Neto por proveedor del período, de mayor a menor bruto.</summary>
     <Fact>
     Public Sub ComprasDelPeriodo_NetoIvaBrutoPorProveedor()
         Dim d = Compras(Today.AddDays(-75), Today)
@@ -194,7 +194,7 @@ Public Class InformesTests
         Return c.Series(nSerie).Points(0).YValues(0)
     End Function
 
-    ''' <summary>Trabajo 13: años y meses con órdenes, gráficos por familia y por proveedor, un comprador por lado con la barra.</summary>
+    ''' <summary>Años y meses con órdenes, gráficos por familia y por proveedor, un comprador por lado con la barra.</summary>
     <Fact>
     Public Sub Cartera_MesesGraficosYCompradores()
         Conecta()

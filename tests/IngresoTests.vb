@@ -1,4 +1,4 @@
-''' <summary>Trabajo 2: el ingreso con la clave de 5 caracteres.</summary>
+''' <summary>El ingreso con la clave de 5 caracteres.</summary>
 Public Class IngresoTests
 
     <Fact>

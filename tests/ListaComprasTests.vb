@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Trabajos 7, 8 y 9: la selección de productos (frmFiltrado), la lista de compras de la ventana
+''' La selección de productos (frmFiltrado), la lista de compras de la ventana
 ''' principal con la memoria (FrmMostrarMemoria) y las compras de un producto en un mes (frmCompras).
 ''' </summary>
 Public Class ListaComprasTests

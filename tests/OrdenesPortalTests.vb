@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports NPOI.XSSF.UserModel
 
 ''' <summary>
-''' Trabajos 14 y 15: las órdenes del portal (frmImportarOrdenesCompra) y los códigos de proveedor
+''' Las órdenes del portal (frmImportarOrdenesCompra) y los códigos de proveedor
 ''' de sus líneas (frmOrdenCompra, TABCODAL). Cada prueba deja la base como la encontró.
 ''' </summary>
 Public Class OrdenesPortalTests

@@ -5,7 +5,7 @@ Imports NPOI.SS.UserModel
 Imports NPOI.XSSF.UserModel
 
 ''' <summary>
-''' Trabajos 16 y 17: las órdenes pendientes leídas de una planilla (FrmListarOC) y la orden XML
+''' Las órdenes pendientes leídas de una planilla (FrmListarOC) y la orden XML
 ''' de un proveedor pasada a archivo CSV de carga (frmPreviewXLM).
 ''' </summary>
 Public Class PlanillasTests
