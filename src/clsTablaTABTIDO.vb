@@ -658,7 +658,7 @@ Public Class clsTablaTABTIDO
 
     Public Function Guardar() As Integer
 
-        Dim oVoucherDetallado() As DataRow
+        Dim oFilas() As DataRow
 
         oCon.Open()
 
@@ -719,37 +719,37 @@ Public Class clsTablaTABTIDO
 
         ' Without a row in Datos with the current TIDO the cache is left as it is. AcceptChanges
         ' then marks the row as unchanged so it does not show as a pending edit.
-        oVoucherDetallado = Datos.Select("TIDO = '" & Replace(lcl_TIDO, "'", "''") & "'")
-        If oVoucherDetallado.Length = 0 Then Exit Function
+        oFilas = Datos.Select("TIDO = '" & Replace(lcl_TIDO, "'", "''") & "'")
+        If oFilas.Length = 0 Then Exit Function
 
         'Se actualiza el dataTable de la clase para no hacernos nuevamente la consulta ala BD
-        oVoucherDetallado(0).BeginEdit()
+        oFilas(0).BeginEdit()
 
-        oVoucherDetallado(0)("NUTIDO") = lcl_NUTIDO
-        oVoucherDetallado(0)("TIDO") = lcl_TIDO
-        oVoucherDetallado(0)("NOTIDO") = lcl_NOTIDO
-        oVoucherDetallado(0)("TIGEDO") = lcl_TIGEDO
-        oVoucherDetallado(0)("LFORMATO") = lcl_LFORMATO
-        oVoucherDetallado(0)("FECHA") = lcl_FECHA
-        oVoucherDetallado(0)("NUEMRO") = lcl_NUEMRO
-        oVoucherDetallado(0)("MEARDO") = lcl_MEARDO
-        oVoucherDetallado(0)("FICO") = lcl_FICO
-        oVoucherDetallado(0)("FIAD") = lcl_FIAD
-        oVoucherDetallado(0)("PERMISOS") = lcl_PERMISOS
-        oVoucherDetallado(0)("STOCK") = lcl_STOCK
-        oVoucherDetallado(0)("TIPOTRANSA") = lcl_TIPOTRANSA
-        oVoucherDetallado(0)("FAMDOCU") = lcl_FAMDOCU
-        oVoucherDetallado(0)("TIDOELEC") = lcl_TIDOELEC
-        oVoucherDetallado(0)("FOLIOELEC") = lcl_FOLIOELEC
+        oFilas(0)("NUTIDO") = lcl_NUTIDO
+        oFilas(0)("TIDO") = lcl_TIDO
+        oFilas(0)("NOTIDO") = lcl_NOTIDO
+        oFilas(0)("TIGEDO") = lcl_TIGEDO
+        oFilas(0)("LFORMATO") = lcl_LFORMATO
+        oFilas(0)("FECHA") = lcl_FECHA
+        oFilas(0)("NUEMRO") = lcl_NUEMRO
+        oFilas(0)("MEARDO") = lcl_MEARDO
+        oFilas(0)("FICO") = lcl_FICO
+        oFilas(0)("FIAD") = lcl_FIAD
+        oFilas(0)("PERMISOS") = lcl_PERMISOS
+        oFilas(0)("STOCK") = lcl_STOCK
+        oFilas(0)("TIPOTRANSA") = lcl_TIPOTRANSA
+        oFilas(0)("FAMDOCU") = lcl_FAMDOCU
+        oFilas(0)("TIDOELEC") = lcl_TIDOELEC
+        oFilas(0)("FOLIOELEC") = lcl_FOLIOELEC
 
-        oVoucherDetallado(0).EndEdit()
-        oVoucherDetallado(0).AcceptChanges()
+        oFilas(0).EndEdit()
+        oFilas(0).AcceptChanges()
 
     End Function
 
     Public Function Eliminar() As Integer
 
-        Dim oVoucherDetallado() As DataRow
+        Dim oFilas() As DataRow
         oCon.Open()
 
         Dim oDataAdapter As New SqlClient.SqlDataAdapter("", oCon)
@@ -769,8 +769,8 @@ Public Class clsTablaTABTIDO
         ' The first Datos row with the current TIDO, if any, is removed. lcl_Indice is not
         ' moved, so afterwards it addresses the following row, or lies past the end if the last
         ' row was removed.
-        oVoucherDetallado = Datos.Select("TIDO = '" & Replace(lcl_TIDO, "'", "''") & "'")
-        If Eliminar > 0 AndAlso oVoucherDetallado.Length > 0 Then Datos.Rows.Remove(oVoucherDetallado(0))
+        oFilas = Datos.Select("TIDO = '" & Replace(lcl_TIDO, "'", "''") & "'")
+        If Eliminar > 0 AndAlso oFilas.Length > 0 Then Datos.Rows.Remove(oFilas(0))
 
     End Function
 

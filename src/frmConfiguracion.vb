@@ -313,15 +313,15 @@ Public Class frmConfiguracion
         Dim oTabla As clsTablaMAEPR, bBorrar As Boolean
         Dim oWorksheet As Microsoft.Office.Interop.Excel.Worksheet, iRenglon As Integer
         Dim objApp As Microsoft.Office.Interop.Excel.Application, sConcepto As String
-        Dim oBrooks As Microsoft.Office.Interop.Excel.Workbook
+        Dim oLibro As Microsoft.Office.Interop.Excel.Workbook
         bBorrar = False
         If MsgBox("Desea precargar el maestro de datos?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Estructura de Conversiones") = MsgBoxResult.Yes Then
             bBorrar = True
         End If
         oTabla = New clsTablaMAEPR
         objApp = New Microsoft.Office.Interop.Excel.Application
-        oBrooks = objApp.Workbooks.Add
-        oWorksheet = oBrooks.ActiveSheet
+        oLibro = objApp.Workbooks.Add
+        oWorksheet = oLibro.ActiveSheet
         iRenglon = 1
         sConcepto = ""
         Me.Cursor = Cursors.WaitCursor

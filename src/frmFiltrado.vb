@@ -39,7 +39,7 @@ Public Class frmFiltrado
         Dim ListaPalabras As List(Of String)
         ListaPalabras = LibreriasRO.SeparaPalabras(TextBox1.Text.Trim)
         Dim TheConsulta As New ClsConsultaSaldo
-        Dim wass() As DataRow
+        Dim Filas() As DataRow
         Dim sCriterio As String = " WHERE "
         Dim sNCriterio As String = ""
         ' Unchecking here unticks the old items before they are cleared, so the "all" box never
@@ -137,10 +137,10 @@ Public Class frmFiltrado
             sNQry &= sNCriterio & " BLOQUEAPR NOT LIKE 'T'"
         End If
         ListView1.Items.Clear()
-        wass = oBusqueda.Datos.Select(sNQry)
+        Filas = oBusqueda.Datos.Select(sNQry)
         Dim tmp As ListViewItem
         Dim x As DataRow
-        For Each x In wass
+        For Each x In Filas
             tmp = New ListViewItem
             tmp.Text = x("KOPR")
             tmp.SubItems.Add(x("NOKOPR"))

@@ -317,14 +317,13 @@ Public Class frmImportarOrdenesCompra
     Private Sub Procesar(ByVal SinDialogo As Boolean)
         Dim Documentos As XmlDocument
         Dim oOrdenes As clsTablaMAEEDO
-        Dim oPdT As clsTablaMAEPR
+        Dim oProductos As clsTablaMAEPR
         Dim oKasiedo As clsTablaKASIEDO
         Dim oKasiddo As clsTablaKASIDDO
         Dim oMaeeen As clsTablaMAEEN
         Dim haylib As Integer
         Dim existedo As Integer
         Dim oSC As clsTablaSucursalesIxlero
-        Dim oTT As clsTablaTablaConversiones
 
         If ListView1.Items.Count = 0 Then
             Exit Sub
@@ -340,9 +339,8 @@ Public Class frmImportarOrdenesCompra
         oOrdenes = New clsTablaMAEEDO
         oSC = New clsTablaSucursalesIxlero
         oMaeeen = New clsTablaMAEEN
-        oTT = New clsTablaTablaConversiones
-        oPdT = New clsTablaMAEPR
-        oPdT.EjecutaQry("SELECT KOPR, NOKOPR, UD01PR, TIPR FROM MAEPR WITH ( NOLOCK )")
+        oProductos = New clsTablaMAEPR
+        oProductos.EjecutaQry("SELECT KOPR, NOKOPR, UD01PR, TIPR FROM MAEPR WITH ( NOLOCK )")
 
         oSC.RecargaDatosTabla()
         Dim DR() As DataRow
@@ -387,7 +385,7 @@ Public Class frmImportarOrdenesCompra
                         item1.SubItems(5).BackColor = Color.Yellow
                         Application.DoEvents()
                     Else
-                        oPdT.Buscar(oListP.CodigoRandom, "KOPR")
+                        oProductos.Buscar(oListP.CodigoRandom, "KOPR")
                     End If
                 Next
                 If item1.SubItems(5).Text = "Aprobado" Then
@@ -451,7 +449,7 @@ Public Class frmImportarOrdenesCompra
 
                                 oKasiddo.ALTERNAT = oItem.CodigoProducto
                                 Dim oT As New clsTablaMAEPR
-                                oKasiddo.TIPR = oPdT.TIPR
+                                oKasiddo.TIPR = oProductos.TIPR
                                 oKasiddo.KOPRCT = oItem.CodigoRandom
                                 oKasiddo.UDTRPR = 1D
                                 oKasiddo.RLUDPR = oItem.RLUD
@@ -1016,15 +1014,15 @@ GoHere:
                     ' gives 18, and the price is recomputed over that quantity. UNIMULTI 1 puts it
                     ' in the first unit and 2 in the second; any other value changes nothing.
                     If CBool(oProdRandom(0).Item("CONMULTI")) Then
-                        Dim umlt = oProdRandom(0).Item("UNIMULTI")
-                        If umlt = 1 Then
+                        Dim UniMulti = oProdRandom(0).Item("UNIMULTI")
+                        If UniMulti = 1 Then
                             .UnidadRandom = tProductos.UD01PR
                             .CantidadRandom = Math.Round(nodo.Elements(oCantidadProducto).Value * oProdRandom(0).Item("MULTIPLO"), 0)
                             .PrecioUnitario = nodo.Elements(oTotalProducto).Value / .CantidadRandom
                             If .RLUD = 1D Then
                                 .CantidadRandom2 = .CantidadRandom
                             End If
-                        ElseIf umlt = 2 Then
+                        ElseIf UniMulti = 2 Then
                             .UnidadRandom = tProductos.UD02PR
                             .CantidadRandom = Math.Round(nodo.Elements(oCantidadProducto).Value * oProdRandom(0).Item("MULTIPLO"), 0)
                             .PrecioUnitario = nodo.Elements(oTotalProducto).Value / .CantidadRandom
