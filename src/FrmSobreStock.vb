@@ -572,12 +572,12 @@ Public Class FrmSobreStock
 
         Analisis.CargaDatos(Analisis.Datos.Rows.IndexOf(Analisis.Datos.Select("KOPR = '" & DataGridView1.Rows(SeleccionMenu.Fila).Cells("Codigo").Value.ToString & "' AND KOSU = '" & DataGridView1.Rows(SeleccionMenu.Fila).Cells(0).Value.ToString.Trim & "'")(0)))
 
-        QuiebreStock = CalculaQuiebre(12, Analisis.KOSU, Analisis.KOPR)
+        QuiebreStock = CalculaQuiebre(Muestra, Analisis.KOSU, Analisis.KOPR)
 
-        ' The average uses a fixed 12-month window of 360 days, less the stock-out days, in 30-day
-        ' months, whatever Muestra is. For example, VENTA 120 with 60 stock-out days gives 120 /
+        ' The average uses the Muestra months of the sales as 30-day months, less the stock-out
+        ' days. For example, with 12 months, VENTA 120 with 60 stock-out days gives 120 /
         ' ((360-60)/30) = 120/10 = 12 a month.
-        Analisis.MEDIA = Analisis.VENTA / ((360 - QuiebreStock) / 30)
+        Analisis.MEDIA = Analisis.VENTA / ((Muestra * 30 - QuiebreStock) / 30)
 
         Analisis.MESES = Analisis.STFI1 / Analisis.MEDIA
 
@@ -592,6 +592,8 @@ Public Class FrmSobreStock
         ValorSobreStock = (Analisis.STFI1 - (CmbMeses.SelectedIndex * Analisis.MEDIA)) * (Analisis.VALOR / Analisis.STFI1)
         If ValorSobreStock < 0 Then ValorSobreStock = 0
         DataGridView1.Rows(SeleccionMenu.Fila).Cells("ValorSobreStock").Value = ValorSobreStock
+        DataGridView1.Rows(SeleccionMenu.Fila).Cells("Valor").Value = Analisis.VALOR - ValorSobreStock
+        MuestraResumen()
 
     End Sub
 
@@ -612,10 +614,10 @@ Public Class FrmSobreStock
 
             Analisis.CargaDatos(Analisis.Datos.Rows.IndexOf(aBuscaRegs(0)))
 
-            QuiebreStock = CalculaQuiebre(12, Analisis.KOSU, Analisis.KOPR)
+            QuiebreStock = CalculaQuiebre(Muestra, Analisis.KOSU, Analisis.KOPR)
 
-            ' This uses the same 360-day, 30-day-month rule as the single-row recalculation.
-            Analisis.MEDIA = Analisis.VENTA / ((360 - QuiebreStock) / 30)
+            ' This uses the same 30-day-month rule as the single-row recalculation.
+            Analisis.MEDIA = Analisis.VENTA / ((Muestra * 30 - QuiebreStock) / 30)
 
             Analisis.MESES = Analisis.STFI1 / Analisis.MEDIA
 
@@ -628,6 +630,7 @@ Public Class FrmSobreStock
             If ValorSobreStock < 0 Then ValorSobreStock = 0
 
             Row.Cells("ValorSobreStock").Value = ValorSobreStock
+            Row.Cells("Valor").Value = Analisis.VALOR - ValorSobreStock
             ' This lets the grid repaint and the form respond during the row-by-row recalculation,
             ' which calls the database once per row.
             Application.DoEvents()

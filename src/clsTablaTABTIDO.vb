@@ -587,9 +587,8 @@ Public Class clsTablaTABTIDO
             .InsertCommand.Parameters.AddWithValue("@NOTIDO", If(lcl_NOTIDO, ""))
             .InsertCommand.Parameters.AddWithValue("@TIGEDO", If(lcl_TIGEDO, ""))
             .InsertCommand.Parameters.AddWithValue("@LFORMATO", lcl_LFORMATO)
-            ' Only hour and minute are sent, as text: a FECHA of 14:35:50 on any day is sent as
-            ' "14:35".
-            .InsertCommand.Parameters.AddWithValue("@FECHA", lcl_FECHA.ToString("HH:mm"))
+            ' An unset FECHA is sent as the text "00:00"; any other FECHA is sent as the date.
+            .InsertCommand.Parameters.AddWithValue("@FECHA", If(lcl_FECHA = Nothing, CObj(lcl_FECHA.ToString("HH:mm")), CObj(lcl_FECHA)))
             .InsertCommand.Parameters.AddWithValue("@NUEMRO", lcl_NUEMRO)
             .InsertCommand.Parameters.AddWithValue("@MEARDO", If(lcl_MEARDO, ""))
             .InsertCommand.Parameters.AddWithValue("@FICO", lcl_FICO)
@@ -691,7 +690,7 @@ Public Class clsTablaTABTIDO
             .UpdateCommand.Parameters.AddWithValue("@NOTIDO", If(lcl_NOTIDO, ""))
             .UpdateCommand.Parameters.AddWithValue("@TIGEDO", If(lcl_TIGEDO, ""))
             .UpdateCommand.Parameters.AddWithValue("@LFORMATO", lcl_LFORMATO)
-            .UpdateCommand.Parameters.AddWithValue("@FECHA", lcl_FECHA.ToString("HH:mm"))
+            .UpdateCommand.Parameters.AddWithValue("@FECHA", If(lcl_FECHA = Nothing, CObj(lcl_FECHA.ToString("HH:mm")), CObj(lcl_FECHA)))
             .UpdateCommand.Parameters.AddWithValue("@NUEMRO", lcl_NUEMRO)
             .UpdateCommand.Parameters.AddWithValue("@MEARDO", If(lcl_MEARDO, ""))
             .UpdateCommand.Parameters.AddWithValue("@FICO", lcl_FICO)

@@ -434,6 +434,7 @@ Public Class frmImportarOrdenesCompra
                             todobien = 1
                             For k2 = 0 To oOrden.Productos.Count - 1
                                 Dim oItem As clsProducto = oOrden.Productos(k2)
+                                If oItem.CodigoProducto = "" Then Exit For
 
                                 oKasiddo.NuevoRegistro()
                                 oKasiddo.IDMAEEDO = .IDMAEEDO
@@ -449,6 +450,7 @@ Public Class frmImportarOrdenesCompra
 
                                 oKasiddo.ALTERNAT = oItem.CodigoProducto
                                 Dim oT As New clsTablaMAEPR
+                                oProductos.Buscar(oItem.CodigoRandom, "KOPR")
                                 oKasiddo.TIPR = oProductos.TIPR
                                 oKasiddo.KOPRCT = oItem.CodigoRandom
                                 oKasiddo.UDTRPR = 1D
@@ -471,8 +473,8 @@ Public Class frmImportarOrdenesCompra
 
                                 oKasiddo.PPPRNELT = oPre.PP01UD
                                 oKasiddo.PPPRNE = oItem.PrecioUnitario
-                                oKasiddo.PPPRBRLT = oPre.PP01UD * (porciva / 100)
-                                oKasiddo.PPPRBR = oPre.PP01UD * (porciva / 100)
+                                oKasiddo.PPPRBRLT = oPre.PP01UD * (1 + porciva / 100)
+                                oKasiddo.PPPRBR = oPre.PP01UD * (1 + porciva / 100)
                                 oKasiddo.POIVLI = porciva
                                 ' Line tax is the fixed porciva applied to the net total:
                                 ' TotalProducto 10000 gives VAIVLI 1900 and VABRLI 11900.
@@ -1027,7 +1029,7 @@ GoHere:
                             .CantidadRandom = Math.Round(nodo.Elements(oCantidadProducto).Value * oProdRandom(0).Item("MULTIPLO"), 0)
                             .PrecioUnitario = nodo.Elements(oTotalProducto).Value / .CantidadRandom
                             If .RLUD = 1D Then
-                                .CantidadRandom = .CantidadRandom2
+                                .CantidadRandom2 = .CantidadRandom
                             End If
                         End If
                     End If
