@@ -104,7 +104,7 @@ Public Class InformesTests
         oForm.Hide()
     End Sub
 
-    ''' <summary>Recalcular: media = venta / ((360 - días de quiebre) / 30), cada fila con su propia sucursal.</summary>
+    ''' <summary>Recalcular: media = venta / ((meses de muestra * 30 - días de quiebre) / 30), cada fila con su propia sucursal; el valor sigue al sobre stock.</summary>
     <Fact>
     Public Sub SobreStock_RecalcularMedia_UsaLaSucursalDeCadaFila()
         Dim oForm = Listado()
@@ -116,13 +116,34 @@ Public Class InformesTests
         oForm.ContextMenuStrip1.Close()
         oForm.RecalculaMediaMenuItem.PerformClick()
         Assert.Equal(CDbl(aFilas(1).Cells("Venta").Value) / ((360 - oForm.CalculaQuiebre(12, aFilas(1).Cells(0).Value.ToString, "FE0004")) / 30), CDbl(aFilas(1).Cells("Media").Value), 6)
-        oForm.BtnRecalcularMedia.PerformClick()
-        For Each r In aFilas
-            Dim nQuiebre = oForm.CalculaQuiebre(12, r.Cells(0).Value.ToString, "FE0004")
-            Dim media = CDbl(r.Cells("Venta").Value) / ((360 - nQuiebre) / 30)
-            Assert.Equal(media, CDbl(r.Cells("Media").Value), 6)
-            Assert.Equal(CDbl(r.Cells("Stock").Value) / media, CDbl(r.Cells("Meses").Value), 6)
-        Next
+        Dim Revisa = Sub(nMeses As Integer)
+                         oForm.BtnRecalcularMedia.PerformClick()
+                         For Each r In aFilas
+                             Dim nQuiebre = oForm.CalculaQuiebre(nMeses, r.Cells(0).Value.ToString, r.Cells("Codigo").Value.ToString)
+                             Dim media = CDbl(r.Cells("Venta").Value) / ((nMeses * 30 - nQuiebre) / 30)
+                             Assert.Equal(media, CDbl(r.Cells("Media").Value), 6)
+                             Assert.Equal(CDbl(r.Cells("Stock").Value) / media, CDbl(r.Cells("Meses").Value), 6)
+                             Assert.Equal(CDbl(r.Cells("ValorTotal").Value), CDbl(r.Cells("Valor").Value) + CDbl(r.Cells("ValorSobreStock").Value), 3)
+                         Next
+                     End Sub
+        Revisa(12)
+        ' EL0001 en CO tiene días de quiebre: el sobre stock recalculado cambia, y el valor y el resumen con él.
+        oForm.BtnBorrarFiltro.PerformClick()
+        oForm.TxtFiltro.Text = "cable 12"
+        aFilas = Filas(oForm.DataGridView1)
+        Dim nFila = aFilas.FindIndex(Function(r) r.Cells(0).Value.ToString = "CO")
+        Llama(oForm, "DataGridView1_CellMouseClick", oForm.DataGridView1, New DataGridViewCellMouseEventArgs(1, nFila, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+        oForm.ContextMenuStrip1.Close()
+        oForm.RecalculaMediaMenuItem.PerformClick()
+        Assert.Equal(CDbl(aFilas(nFila).Cells("ValorTotal").Value), CDbl(aFilas(nFila).Cells("Valor").Value) + CDbl(aFilas(nFila).Cells("ValorSobreStock").Value), 3)
+        Assert.Equal(aFilas.Sum(Function(r) CDbl(r.Cells("Valor").Value)), CDbl(oForm.DataGridView2.Rows(0).Cells("ValorResumen").Value), 3)
+        Revisa(12)
+        ' Con 6 meses de muestra la venta es de 6 meses y la media se saca sobre ellos.
+        oForm.ComboBox2.SelectedIndex = 1
+        oForm.BtnListar.PerformClick()
+        aFilas = Filas(oForm.DataGridView1)
+        Assert.NotEmpty(aFilas)
+        Revisa(6)
         oForm.Hide()
     End Sub
 

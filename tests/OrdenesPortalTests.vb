@@ -45,6 +45,9 @@ Public Class OrdenesPortalTests
     Public Sub Ordenes_CargarFiltrarProcesarExportarYAnular()
         Dim oForm = AbreOrdenes()
         Try
+            ' La 2002 trae al final una línea sin código, y sus dos productos son de tipos distintos.
+            Sql("UPDATE MAEEOC SET XML = REPLACE(XML, '</Detalle>', '<Producto><CodigoProducto></CodigoProducto></Producto></Detalle>') WHERE NroOrdenCompra = 2002")
+            Sql("UPDATE MAEPR SET TIPR = 'FSV' WHERE KOPR = 'EL0003'")
             Assert.Equal("1005=Cargado 2001=Pendiente 2002=Pendiente 2003=Proveedor 2004=Anulado", Carga(oForm))
             Assert.Equal("Cant.Ordenes: 5", oForm.Label2.Text)
 
@@ -66,8 +69,8 @@ Public Class OrdenesPortalTests
             Dim sId = Sql("SELECT IDMAEEDO FROM KASIEDO WHERE LIBRO = '0000002002'")
             Assert.Equal("OCC;0000002002;CH;76222222;JPR;250000;297500;TABPP01C",
                          Sql("SELECT TIDO, NUDO, SUDO, ENDOFI, KOFUDO, VANEDO, VABRDO, LISACTIVA FROM KASIEDO WHERE IDMAEEDO = " & sId))
-            Assert.Equal("00001;04;EL0001;5;RL;0,05;190000|00002;04;EL0003;500;UN;5;60000",
-                         Sql("SELECT NULIDO, BOSULIDO, KOPRCT, CAPRCO1, UD01PR, CAPRCO2, VANELI FROM KASIDDO WHERE IDMAEEDO = " & sId & " ORDER BY NULIDO"))
+            Assert.Equal("00001;04;EL0001;FPN;5;RL;0,05;190000;45220|00002;04;EL0003;FSV;500;UN;5;60000;1428",
+                         Sql("SELECT NULIDO, BOSULIDO, KOPRCT, TIPR, CAPRCO1, UD01PR, CAPRCO2, VANELI, ROUND(PPPRBRLT, 2) FROM KASIDDO WHERE IDMAEEDO = " & sId & " ORDER BY NULIDO"))
             Assert.Equal("", Sql("SELECT NUDO FROM KASIEDO WHERE LIBRO = '0000002003'"))
             ' El estado grabado sigue a la orden cuando un filtro rehace la lista.
             oForm.CmbProveedores.SelectedItem = "DIELECTRICA"
@@ -105,6 +108,8 @@ Public Class OrdenesPortalTests
             Sql("DELETE FROM KASIDDO WHERE IDMAEEDO IN (SELECT IDMAEEDO FROM KASIEDO WHERE LIBRO = '0000002002')")
             Sql("DELETE FROM KASIEDO WHERE LIBRO = '0000002002'")
             Sql("UPDATE MAEEOC SET Estado = '' WHERE NroOrdenCompra = 2001")
+            Sql("UPDATE MAEEOC SET XML = REPLACE(XML, '<Producto><CodigoProducto></CodigoProducto></Producto>', '') WHERE NroOrdenCompra = 2002")
+            Sql("UPDATE MAEPR SET TIPR = 'FPN' WHERE KOPR = 'EL0003'")
         End Try
     End Sub
 
@@ -131,6 +136,10 @@ Public Class OrdenesPortalTests
 
     <Fact>
     Public Sub CargarOrdenes_SucursalConDosBodegas_PreguntaUnaVezYLaEligeParaSusOrdenes()
+        ' EL0003 de una sola unidad, su código del proveedor con múltiplo en la segunda unidad.
+        Conecta()
+        Sql("UPDATE MAEPR SET UD02PR = 'UN' WHERE KOPR = 'EL0003'")
+        Sql("UPDATE TABCODAL SET UNIMULTI = 2 WHERE KOPRAL = 'E-503'")
         Dim oForm = AbreOrdenes()
         Try
             Dim preguntas As New List(Of String)
@@ -140,11 +149,15 @@ Public Class OrdenesPortalTests
             Dim Ordenes = CType(GetType(frmImportarOrdenesCompra).GetField("Ordenes", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm), Collection)
             Assert.Equal("1005:CH04 2001:CO02 2002:CH04 2003:TA03 2004:TA03",
                          String.Join(" ", Ordenes.Cast(Of clsOrdenDeCompra).Select(Function(o) o.NOrden & ":" & o.Sucursal.Codigo & o.Sucursal.Bodega)))
+            Dim oLinea As clsProducto = CType(Ordenes("2002"), clsOrdenDeCompra).Productos(1)
+            Assert.Equal("UN 500 500 120", oLinea.UnidadRandom & " " & oLinea.CantidadRandom & " " & oLinea.CantidadRandom2 & " " & oLinea.PrecioUnitario)
             preguntas.Clear()
             Carga(oForm, preguntas)
             Assert.Empty(preguntas)
         Finally
             oForm.Close()
+            Sql("UPDATE MAEPR SET UD02PR = 'CJ' WHERE KOPR = 'EL0003'")
+            Sql("UPDATE TABCODAL SET UNIMULTI = 1 WHERE KOPRAL = 'E-503'")
         End Try
     End Sub
 
